@@ -1,0 +1,8 @@
+''' <summary>
+''' Abstract base type with no members of its own beyond VBConverterObject.
+''' </summary>
+Public MustInherit Class Classifier
+	Inherits VBConverterObject
+	
+
+End Class

@@ -1,0 +1,13 @@
+''' <summary>
+''' Location and severity shared by every reported problem: project, file, line number and line
+''' text.
+''' </summary>
+Public Interface IProblem
+
+    Function LineNbr() As Integer
+    Function ProjectName() As String
+    Function FileName() As String
+    Function LineText() As String
+    Function Severity() As ModMain.Severity
+
+End Interface

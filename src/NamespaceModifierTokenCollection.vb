@@ -1,0 +1,17 @@
+Public NotInheritable Class NamespaceModifierTokenCollection
+    Inherits ModifierTokenCollection
+
+#Region "Constructors"
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    ''' <summary>
+    ''' The start and end indexes are passed to the base collection unchanged.
+    ''' </summary>
+    Public Sub New(ByVal tokenCollection As TokenCollection, ByVal startIndex As Integer, ByVal endIndex As Integer)
+        MyBase.New(tokenCollection, startIndex, endIndex)
+    End Sub
+#End Region
+
+End Class

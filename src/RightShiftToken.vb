@@ -1,0 +1,20 @@
+''' <summary>
+''' Token for the &gt;&gt; operator. Keyword gives its source text.
+''' </summary>
+Public NotInheritable Class RightShiftToken
+    Inherits ShiftToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Overrides Function IsRightShiftToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return ">>"
+        End Get
+    End Property
+End Class

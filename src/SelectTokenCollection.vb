@@ -1,0 +1,15 @@
+''' <summary>
+''' Holds the tested expression of a Select statement, built by SelectLine.Parse.
+''' </summary>
+Public NotInheritable Class SelectTokenCollection
+	Inherits StatementTokenCollection
+
+	Public Sub New()
+		MyBase.New()
+	End Sub
+
+	Public Sub New(ByVal tokenCollection As TokenCollection, ByVal startIndex As Integer, ByVal endIndex As Integer)
+		MyBase.New(tokenCollection, startIndex, endIndex)
+	End Sub
+
+End Class

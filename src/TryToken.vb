@@ -1,0 +1,16 @@
+''' <summary>
+''' TryLine.Match tests for this keyword as the first token of a line.
+''' </summary>
+Public NotInheritable Class TryToken
+	Inherits KeywordToken
+
+	Public Overrides Function IsTryToken() As Boolean
+		Return True
+	End Function
+
+	Public Overrides ReadOnly Property Keyword() As String
+		Get
+			Return "Try"
+		End Get
+	End Property
+End Class

@@ -1,0 +1,32 @@
+''' <summary>
+''' Problem for an AddHandler statement. Unlike the other event-handling problems, IsActive returns
+''' False here.
+''' </summary>
+Public NotInheritable Class VBLineProblemAddHandler
+    Inherits VBLineProblem
+    Implements IConversionProblem
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    ''' <summary>
+    ''' Typed to AddHandlerLine. Setting LogicalLine also fills File and Project, so the line must
+    ''' not be Nothing.
+    ''' </summary>
+    Public Sub New(ByVal line As AddHandlerLine)
+        Me.New()
+        Me.LogicalLine = line
+    End Sub
+    Public Function ErrorText() As String Implements IConversionProblem.ErrorText
+        Return "Add handler statement found."
+    End Function
+
+    Public Overrides Function Severity() As ModMain.Severity Implements IConversionProblem.Severity
+        Return ModMain.Severity.Low
+    End Function
+    Public Overrides Function IsActive() As Boolean
+        Return False
+    End Function
+    Public Function SuggestedAction() As String Implements IConversionProblem.SuggestedAction
+        Return "Event handling is fundamentally different in C# than in VB.Net.  Remove event handling logic or manually change after conversion."
+    End Function
+End Class
