@@ -343,7 +343,7 @@ Public Class ArgumentDefinition
         If Me.Value Is Nothing Then
             Return "null"
         Else
-            Return CType(Me.Value, Token).ToTargetLanguage
+            Return Me.Value.ToTargetLanguage
         End If
     End Function
     Public Function IsByRef() As Boolean

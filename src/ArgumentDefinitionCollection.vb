@@ -78,7 +78,7 @@ Public NotInheritable Class ArgumentDefinitionCollection
             If ard.Value Is Nothing Then
                 Result += ", null"
             Else
-                Result += ", " + CType(ard.Value, Token).ToTargetLanguage()
+                Result += ", " + ard.Value.ToTargetLanguage()
             End If
 
         Next n

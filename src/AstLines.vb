@@ -71,7 +71,7 @@ Public NotInheritable Class CatchLine : Inherits AggregateLogicalLine
         End If
 
         ' The index of the first As token, or -1 if there is none.
-        Dim asIndex As Integer = Me(GetType(AsToken), 0)
+        Dim asIndex As Integer = Me.IndexOfFirstTokenType(GetType(AsToken), 0)
         If asIndex <> -1 Then
             Dim typeToken As Token = CType(Me.Tokens.Contents(asIndex + 1), Token)
             ' The token after As must be an identifier; otherwise the line fails to parse.
@@ -87,7 +87,7 @@ Public NotInheritable Class CatchLine : Inherits AggregateLogicalLine
             End If
         End If
 
-        Dim whenIndex As Integer = Me(GetType(WhenToken), 0)
+        Dim whenIndex As Integer = Me.IndexOfFirstTokenType(GetType(WhenToken), 0)
         If whenIndex <> -1 Then
             Dim lastToken As Token = Me.LastLogicalToken
             If lastToken Is Nothing Then

@@ -39,7 +39,7 @@ Public Class ClassLine
 	
 	End Sub
 
-	Public ReadOnly Property Arguments() As ArgumentDefinitionCollection
+	Public ReadOnly Property Arguments() As ArgumentDefinitionCollection Implements IIdentifierDefinition.Arguments
 		Get
 			Return MyBase.Arguments
 		End Get
@@ -70,7 +70,7 @@ Public Class ClassLine
        ''' Created empty on first read, so callers never get Nothing unless Nothing is assigned.
        ''' </summary>
        Private m_References As TermCollection
-       Public Property References() As TermCollection
+       Public Property References() As TermCollection Implements IIdentifierDefinition.References
            Get
                If Me.m_References Is Nothing Then
                    Me.m_References = New TermCollection()
@@ -174,7 +174,7 @@ Public Class ClassLine
        ''' base. With no Inherits anywhere, the base is System.Object. A base token that did not
        ''' resolve gives Nothing, which also ends the chain walks in callers.
        ''' </summary>
-       Public ReadOnly Property Superclass() As IClassDefinition
+       Public ReadOnly Property Superclass() As IClassDefinition Implements IClassDefinition.Superclass
            Get
                Dim superClassToken As SuperclassReferenceToken = Me.SuperclassToken
                If superClassToken Is Nothing Then
@@ -280,7 +280,7 @@ Public Class ClassLine
 	''' identifier and includeProtected are ignored; the term is resolved against the class name
 	''' alone. Errors are reported and treated as unresolved.
 	''' </summary>
-	Public NotOverridable Overrides ReadOnly Property ResolveTerm(ByVal term As Term, Optional ByVal identifier As String = "", Optional ByVal includeProtected As Boolean = False) As Boolean
+	Public NotOverridable Overrides ReadOnly Property ResolveTerm(ByVal term As Term, Optional ByVal identifier As String = "", Optional ByVal includeProtected As Boolean = False) As Boolean Implements IIdentifierDefinition.ResolveTerm
 		Get
 			Try
 				ResolveTerm = Me.Name.ResolveTerm(term, "")
@@ -517,7 +517,7 @@ Public Class ClassLine
                        Dim t As Term
                        For Each l In Me.AllLogicalLines.Contents
                            For Each t In l.TermsNamed("ShutDownStyle")
-                               t.Value = "ShutdownStyle"
+                               t.Term = "ShutdownStyle"
                            Next
                        Next
 
@@ -543,13 +543,21 @@ Public Class ClassLine
 
 	End Function
 
-	Public ReadOnly Property Self() As VBConverterObject
+	''' <summary>
+	''' A class of the converted project has no loaded type, so it maps to Object like any
+	''' identifier token.
+	''' </summary>
+	Public Function SystemType() As System.Type Implements IIdentifierDefinition.SystemType
+		Return GetType(Object)
+	End Function
+
+	Public ReadOnly Property Self() As VBConverterObject Implements IClassDefinition.Self
 		Get
 			Return Me
 		End Get
 	End Property
 	
-	Public NotOverridable Overloads Overrides Property Type() As IIdentifierDefinition
+	Public NotOverridable Overloads Overrides Property Type() As IIdentifierDefinition Implements IIdentifierDefinition.Type
 		Get
 			Return MyBase.Type
 		End Get
@@ -559,7 +567,7 @@ Public Class ClassLine
 		End Set
 	End Property
 
-	Public Property Terms() As TermCollection
+	Public Property Terms() As TermCollection Implements IIdentifierDefinition.Terms
 		Get
 			Return Nothing
 		End Get
@@ -569,46 +577,46 @@ Public Class ClassLine
 		End Set
 	End Property
 
-	Public ReadOnly Property IsArray() As Boolean
+	Public ReadOnly Property IsArray() As Boolean Implements IIdentifierDefinition.IsArray
 		Get
 			IsArray = False
 		End Get
 	End Property
 
-	Public NotOverridable Overloads Overrides Function IsClassNameToken() As Boolean
+	Public NotOverridable Overloads Overrides Function IsClassNameToken() As Boolean Implements IIdentifierDefinition.IsClassNameToken
 		IsClassNameToken = MyBase.IsClassNameToken
 	End Function
 
-	Public Function IsMethod() As Boolean
+	Public Function IsMethod() As Boolean Implements IIdentifierDefinition.IsMethod
 		IsMethod = False
 	End Function
 
-	Public NotOverridable Overloads Overrides Function IsRoutineNameToken() As Boolean
+	Public NotOverridable Overloads Overrides Function IsRoutineNameToken() As Boolean Implements IIdentifierDefinition.IsRoutineNameToken
 		IsRoutineNameToken = MyBase.IsRoutineNameToken
 	End Function
 
-	Public NotOverridable Overloads Overrides Function IsVariableNameToken() As Boolean
+	Public NotOverridable Overloads Overrides Function IsVariableNameToken() As Boolean Implements IIdentifierDefinition.IsVariableNameToken
 		IsVariableNameToken = MyBase.IsVariableNameToken
 	End Function
 
-	Public ReadOnly Property ModuleName() As String
+	Public ReadOnly Property ModuleName() As String Implements IIdentifierDefinition.ModuleName
 		Get
 			ModuleName = ""
 		End Get
 	End Property
 
-	Public NotOverridable Overloads Overrides Function Description() As String
+	Public NotOverridable Overloads Overrides Function Description() As String Implements IIdentifierDefinition.Description
 		Description = MyBase.Description
 	End Function
 
-	Public Function TargetLanguageEventHandler(ByVal delegateTokens As DelegateTokenCollection, Optional ByVal qualifier As String = "") As String
+	Public Function TargetLanguageEventHandler(ByVal delegateTokens As DelegateTokenCollection, Optional ByVal qualifier As String = "") As String Implements IIdentifierDefinition.TargetLanguageEventHandler
 		TargetLanguageEventHandler = ""
 	End Function
 
 	''' <summary>
 	''' Collects constructors from every partial part of the class, not just this line.
 	''' </summary>
-	Public Function Constructors() As SameNamedMethods
+	Public Function Constructors() As SameNamedMethods Implements IIdentifierDefinition.Constructors
 		Dim sn As New SameNamedMethods("New")
 		Dim l As LogicalLine
 		For Each l In Me.LogicalLinesInAllMatchingClassLines.Contents
@@ -623,7 +631,7 @@ Public Class ClassLine
 	''' Matches only the bare name ICollection, compared case-insensitively; a qualified name
 	''' does not match.
 	''' </summary>
-	Public Function ImplementsCollectionInterface() As Boolean
+	Public Function ImplementsCollectionInterface() As Boolean Implements IIdentifierDefinition.ImplementsCollectionInterface
 		Dim i As Token
 		For Each i In Me.[Implements].Contents
 			If i.Value.ToUpper = "ICOLLECTION" Then
@@ -633,7 +641,7 @@ Public Class ClassLine
 		Return False
 	End Function
 
-	Public NotOverridable Overloads Overrides Function IsArgumentNameToken() As Boolean
+	Public NotOverridable Overloads Overrides Function IsArgumentNameToken() As Boolean Implements IIdentifierDefinition.IsArgumentNameToken
 		IsArgumentNameToken = False
 	End Function
 
@@ -646,7 +654,7 @@ Public Class ClassLine
 		End Get
 	End Property
 
-	Public Function IsStruct() As Boolean
+	Public Function IsStruct() As Boolean Implements IIdentifierDefinition.IsStruct
 		IsStruct = False
 	End Function
 
@@ -674,7 +682,7 @@ Public Class ClassLine
 	''' Strict: a class is not its own subclass, and Nothing is never a base. Stops when the
 	''' chain reaches an unresolved base.
 	''' </summary>
-	Public Function IsSubClassOf(ByVal c As ClassLine) As Boolean Implements IClassDefinition.IsSubClassOf
+	Public Function IsSubClassOf(ByVal c As ClassLine) As Boolean
 
 		If c Is Nothing Then
 			Return False
@@ -695,17 +703,17 @@ Public Class ClassLine
 
 		Return False
 	End Function
-	Public Overrides Function IsExternalObject() As Boolean
+	Public Overrides Function IsExternalObject() As Boolean Implements IIdentifierDefinition.IsExternalObject
 		Return False
 	End Function
 
-	Public Overrides Function IsTypeNameToken() As Boolean
+	Public Overrides Function IsTypeNameToken() As Boolean Implements IIdentifierDefinition.IsTypeNameToken
 
 		Return MyBase.IsTypeNameToken
 
 	End Function
 
-	Public Overrides Function IsSubNameToken() As Boolean
+	Public Overrides Function IsSubNameToken() As Boolean Implements IIdentifierDefinition.IsSubNameToken
 
 		Return MyBase.IsSubNameToken
 

@@ -58,8 +58,8 @@ Public NotInheritable Class CompilerErrorFix
     ''' set.
     ''' </summary>
     Public Function ExportLine() As String
-        ExportLine = Me.CompilerError.Self.ErrorNumber & "," & Me.CompilerError.Self.FileName & "," & Me.CompilerError.Self.Line & "," & _
-            StripWhitespace(Me.CompilerError.Self.ErrorText) & "," & Me.CompilerError.Self.Column & "," & _
+        ExportLine = Me.CompilerError.v.ErrorNumber & "," & Me.CompilerError.v.FileName & "," & Me.CompilerError.v.Line & "," & _
+            StripWhitespace(Me.CompilerError.v.ErrorText) & "," & Me.CompilerError.v.Column & "," & _
             StripWhitespace(Me.TextBefore) & "," & StripWhitespace(Me.TextAfter) & "," & _
             Me.NbrUsedLines & "," & Me.NbrAvailableLines & "," & _
             Me.CompilerError.FixMethod.ToString

@@ -72,7 +72,7 @@ Public NotInheritable Class ConditionalConstantLine
 
 		' The expression starts after the first "=" only. If there is no "=", the line is
 		' rejected.
-		Dim FirstEqualsTokenIndex As Integer = Me.Item(GetType(EqualsToken))
+		Dim FirstEqualsTokenIndex As Integer = Me.IndexOfFirstTokenType(GetType(EqualsToken))
 		If FirstEqualsTokenIndex = -1 Then Return False
 
 		Dim LastLogicalToken As Token = Me.LastLogicalToken

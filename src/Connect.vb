@@ -72,7 +72,7 @@ Public Class Connect
 			' exception is swallowed, for example when the command already exists from an
 			' earlier load, so connection still completes.
 			MyCommand = applicationObject.Commands.AddNamedCommand(MyAddIn, "vbtojs2003", "LorneRex VB.Net to J# Converter", "LorneRex VB.Net to J# Converter", True, 0, Nothing, 16)
-			MyCommand.AddControl(CType(applicationObject.CommandBars, Microsoft.Office.Core._CommandBars).Item("Tools"), 1)
+			MyCommand.AddControl(CType(applicationObject.CommandBars, Microsoft.VisualStudio.CommandBars._CommandBars).Item("Tools"), 1)
 		Catch ex As System.Exception
 		End Try
 	End Sub

@@ -58,7 +58,7 @@ Public Class DelegateLine
 		' The name is the second token after Delegate and must not lie past the last logical
 		' token.
 		If iTk + 2 > fn.LogicalLineIndex Then Return False
-		Me.Name = New DelegateNameToken(Tokens.Contents(iTk + 2))
+		Me.Name = New DelegateNameToken(Tokens.Token(iTk + 2))
 
 		Arguments = Nothing
 		Dim iParen As Integer = Me(GetType(LeftParenToken), 0)

@@ -39,7 +39,7 @@ Public NotInheritable Class DoLine
 		Dim lTk As Token = LastLogicalToken
 		If IsNothing(lTk) Then Return False
 
-		Dim iTk As Integer = Me(GetType(UntilToken), 0)
+		Dim iTk As Integer = Me.IndexOfFirstTokenType(GetType(UntilToken), 0)
 		' The Until condition spans from the token after Until to the last logical token.
 		If iTk <> -1 Then UntilCondition = New LogicalTokenCollection(Tokens, iTk + 1, lTk.LogicalLineIndex)
 		Return True

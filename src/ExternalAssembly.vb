@@ -68,7 +68,7 @@ Public NotInheritable Class ExternalAssembly
                 Dim aTypeName As String
                 ' When no identifier is given, the term's own text is resolved.
                 If identifier = "" Then
-                    aTypeName = term.o
+                    aTypeName = term.Term
                 Else
                     aTypeName = identifier
                 End If
@@ -172,8 +172,8 @@ Public NotInheritable Class ExternalAssembly
                         For Each s As String In namespaceString.Split(New Char() {"."c})
                             ' Copies the assembly's casing of the matching namespace segment
                             ' onto the term text.
-                            If ShouldCorrectSpelling(s, term.o) Then
-                                term.o = s
+                            If ShouldCorrectSpelling(s, term.Term) Then
+                                term.Term = s
                                 Exit For
                             End If
                         Next
@@ -200,7 +200,7 @@ Public NotInheritable Class ExternalAssembly
                 ' Each log record holds: assembly name, term, identifier, includeProtected,
                 ' argument count, 0 or 1 for success, and the definition name.
                 If LogExternalAssemblyResolutions Then
-                    LogFile.WriteLine(Name + "," + term.o + "," + identifier + "," + includeProtected.ToString() + "," + callingArguments.ToString() + ",0,nothing")
+                    LogFile.WriteLine(Name + "," + term.Term + "," + identifier + "," + includeProtected.ToString() + "," + callingArguments.ToString() + ",0,nothing")
                 End If
                 ' Uses the same conditions as the cache check above. A key reaching here is
                 ' therefore absent, so Add does not fail on a duplicate.
@@ -218,7 +218,7 @@ Resolved:
                     If Not IsNothing(term.Definition) Then
                         definitionName = term.Definition.FullName()
                     End If
-                    LogFile.WriteLine(Name + "," + term.o + "," + identifier + "," + includeProtected.ToString() + "," + callingArguments.ToString() + ",1," + definitionName)
+                    LogFile.WriteLine(Name + "," + term.Term + "," + identifier + "," + includeProtected.ToString() + "," + callingArguments.ToString() + ",1," + definitionName)
                 End If
                 Return True
             Catch e As Exception

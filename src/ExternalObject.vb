@@ -37,7 +37,7 @@ Public MustInherit Class ExternalObject : Inherits VBConverterObject : Implement
         End Set
     End Property
 
-    Public Overrides Function IsExternalObject() As Boolean
+    Public Overrides Function IsExternalObject() As Boolean Implements IIdentifierDefinition.IsExternalObject
         Return True
     End Function
 

@@ -126,7 +126,7 @@ Public Class ExternalType
             Try
                 ' endingTerm -1 means through the last term.
                 If endingTerm = -1 Then endingTerm = t.Terms.Ubound
-                Dim composedName As String = t(startingTerm, endingTerm)
+                Dim composedName As String = t.Name(startingTerm, endingTerm)
                 If composedName.Length = 0 Then Return Nothing
 
                 ' Is it a type?
@@ -302,13 +302,13 @@ Public Class ExternalType
                 End If
                 Dim member As ExternalObject
                 If identifier = "" Then
-                    member = GetExternalObject(term.o, includeProtected, arguments)
+                    member = GetExternalObject(term.Term, includeProtected, arguments)
                 Else
                     Dim identifierStarted As String = identifier
                     ' The supplied identifier is tried first; the term's own text is the fallback.
                     member = GetExternalObject(identifier, includeProtected, arguments)
                     If IsNothing(member) Then
-                        member = GetExternalObject(term.o, includeProtected, arguments)
+                        member = GetExternalObject(term.Term, includeProtected, arguments)
                     End If
                 End If
                 If IsNothing(member) Then
@@ -353,7 +353,7 @@ Public Class ExternalType
         End Set
     End Property
 
-    Public ReadOnly Property Self() As VBConverterObject
+    Public ReadOnly Property Self() As VBConverterObject Implements IClassDefinition.Self
         Get
             Return Me
         End Get

@@ -65,7 +65,7 @@ Public NotInheritable Class ForEachLine
         'Time to set the Collection field
 
 
-        iToken = Me.Item(GetType(InToken))
+        iToken = Me.IndexOfFirstTokenType(GetType(InToken))
         If iToken = -1 Then Return False
 
         lltLastLogicalToken = Me.LastLogicalToken()
@@ -126,7 +126,7 @@ Public NotInheritable Class ForEachLine
         If Not (Me.LoopControlVariableDef Is Nothing) Then
             sLoopControlVariable = Me.LoopControlVariableDef.Name.ToTargetLanguage()
         Else
-            sLoopControlVariable = Me.LoopControlVariable.Item(0, -1)
+            sLoopControlVariable = Me.LoopControlVariable.Name(0, -1)
         End If
 
         ' Two loops over the same variable in one routine would otherwise declare the same
@@ -170,7 +170,7 @@ Public NotInheritable Class ForEachLine
             sb.Append(" ")
             sb.Append(Me.LoopControlVariableDef.Name.ToTargetLanguage)
         Else
-            sb.Append(Me.LoopControlVariable.Item(0, -1))
+            sb.Append(Me.LoopControlVariable.Name(0, -1))
         End If
         sb.Append(" = ")
         sb.Append(sEnumerator)

@@ -88,12 +88,12 @@ Public NotInheritable Class ForLine
         End If
 
         ' A -1 index means the token is absent; without = or To the line is not accepted.
-        iEquals = Me.Item(GetType(EqualsToken))
+        iEquals = Me.IndexOfFirstTokenType(GetType(EqualsToken))
         If iEquals = -1 Then Return False
-        iTo = Me.Item(GetType(ToToken))
+        iTo = Me.IndexOfFirstTokenType(GetType(ToToken))
         If iTo = -1 Then Return False
         ' Step is optional, so -1 here is not a failure.
-        iStep = Me.Item(GetType(StepToken))
+        iStep = Me.IndexOfFirstTokenType(GetType(StepToken))
 
         '<start expr> consists of the token succeeding the "="
         '                        and ending with token preceding the "to"

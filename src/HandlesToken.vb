@@ -47,10 +47,10 @@ Public NotInheritable Class HandlesClauseToken
         MyBase.New(logicalLineTokenCollection, logicalLineIndex, value, inAttribute)
     End Sub
     Public Function EventName() As String
-        Return LastTerm.o
+        Return LastTerm.Term
     End Function
     Public Function VarName() As String
-        Return FirstTerm.o
+        Return FirstTerm.Term
     End Function
 
     ''' <summary>
@@ -88,7 +88,7 @@ Public NotInheritable Class HandlesClauseToken
                 For i = 0 To parts.GetUpperBound(0)
                     nm = parts(i)
                     For j = 0 To terms.ContentsCount - 1
-                        mnm = CType(terms(j), Term).o
+                        mnm = CType(terms(j), Term).Term
                         If mnm.ToUpper = nm.ToUpper Then
                             Dim k As Integer
                             For k = 0 To j - 1

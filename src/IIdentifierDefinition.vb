@@ -53,4 +53,8 @@ Public Interface IIdentifierDefinition
     Function IsEnum() As Boolean
     Function IsTokenDefinition() As Boolean
     Function DefaultPropertyName() As String
+    Property [Type]() As IIdentifierDefinition
+    ReadOnly Property Arguments() As ArgumentDefinitionCollection
+    Default ReadOnly Property ResolveTerm(ByVal term As Term, Optional ByVal identifier As String = "", _
+                Optional ByVal includeProtected As Boolean = False) As Boolean
 End Interface

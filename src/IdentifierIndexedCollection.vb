@@ -22,7 +22,7 @@ Public Class IdentifierIndexedCollection
         ' Me is never indexed.
         If key.ToUpper = "ME" Then Exit Sub
         ' The first token of a name creates its bucket and later tokens are appended to it.
-        If Not Me(key) Then
+        If Not Me.Contains(key) Then
             MyBase.Add(key, New SameNamedIdentifierTokenCollection)
         End If
         CType(Item(key), SameNamedIdentifierTokenCollection).Add(t)
@@ -31,7 +31,7 @@ Public Class IdentifierIndexedCollection
     'Resolve the given token to see if it is found in the identifiercollection  
     Default Public ReadOnly Overloads Property ResolveTerm(ByVal term As Term, Optional ByVal namespaceString As String = "") As Boolean
         Get
-            Dim tstr As String = term.o.ToUpper
+            Dim tstr As String = term.Term.ToUpper
             If namespaceString <> "" Then
                 ' The namespace prefix is skipped when the term is the namespace itself. For
                 ' example, term Foo in namespace Ns is looked up as NS.FOO.
@@ -40,12 +40,12 @@ Public Class IdentifierIndexedCollection
                     tstr = namespaceString.ToUpper & "." & tstr
                 End If
             End If
-            If Not Me(tstr) Then
+            If Not Me.Contains(tstr) Then
                 ' Falls back to the name without its 12-character EVENTHANDLER suffix, so
                 ' CLICKEVENTHANDLER is looked up as CLICK.
                 If tstr Like "*EVENTHANDLER" Then
                     tstr = Left(tstr, tstr.Length - 12)
-                    If Not Me(tstr) Then
+                    If Not Me.Contains(tstr) Then
                         Return False
                     End If
                 Else
@@ -66,7 +66,7 @@ Public Class IdentifierIndexedCollection
 
             ' Returns Nothing when the name is unknown, but an empty collection when the name
             ' exists with no routine declarations.
-            If Not Me(nameu) Then
+            If Not Me.Contains(nameu) Then
                 Return Nothing
             End If
             methodlist = CType(Item(nameu), SameNamedIdentifierTokenCollection)
@@ -87,7 +87,7 @@ Public Class IdentifierIndexedCollection
             Dim nameu As String = name.ToUpper
             Dim m As RoutineLineAbstract
 
-            If Not Me(nameu) Then
+            If Not Me.Contains(nameu) Then
                 Return Nothing
             End If
             methodlist = CType(Item(nameu), SameNamedIdentifierTokenCollection)

@@ -206,8 +206,8 @@ Public Class IdentifierReferenceToken
                 For i = 0 To Definition.Terms.Length - 1
                     term = DirectCast(Terms(j), Term)
                     definitionTerm = DirectCast(Definition.Terms(i), Term)
-                    If ShouldCorrectSpelling(definitionTerm.o, term.o) Then
-                        term.o = definitionTerm.o
+                    If ShouldCorrectSpelling(definitionTerm.Term, term.Term) Then
+                        term.Term = definitionTerm.Term
                     End If
                 Next
             Next
@@ -237,10 +237,10 @@ Public Class IdentifierReferenceToken
         Try
             If IsNothing(Project) Then Exit Sub
             If IsNothing(FirstTerm()) Then Exit Sub
-            If IsNothing(FirstTerm().o) Then Exit Sub
+            If IsNothing(FirstTerm().Term) Then Exit Sub
             If IsNothing(Project.RootNamespace) Then Exit Sub
 
-            If FirstTerm().o.ToUpper = Project.RootNamespace.ToUpper Then
+            If FirstTerm().Term.ToUpper = Project.RootNamespace.ToUpper Then
                 Dim index As Integer = InStr(Value, ".")
                 If index = 0 Then Exit Sub
                 Dim identifer As String = Mid(Value, index + 1)
@@ -258,7 +258,7 @@ Public Class IdentifierReferenceToken
     Private Sub ReplaceFirstTermIfBuiltInType()
         ' Replace Reserved type names with C# / Java public names
         Try
-            Dim firstTermName As String = FirstTerm().o.ToUpper()
+            Dim firstTermName As String = FirstTerm().Term.ToUpper()
             Dim replacement As String
             If firstTermName = "DATE" Then
                 replacement = "DateTime"
@@ -345,7 +345,7 @@ Public Class IdentifierReferenceToken
 
             ' The dotted identifier grows one term at a time. For "a.b.c", term 1 gets "a.b" and
             ' term 2 gets "a.b.c".
-            Dim identifier As String = DirectCast(Terms.Contents(0), Term).o
+            Dim identifier As String = DirectCast(Terms.Contents(0), Term).Term
             Dim i As Integer
             Dim term As Term
             Dim previousTerm As Term
@@ -353,7 +353,7 @@ Public Class IdentifierReferenceToken
             For i = 1 To Terms.ContentsCount - 1
                 term = DirectCast(Terms.Contents(i), Term)
                 previousTerm = DirectCast(Terms.Contents(i - 1), Term)
-                identifier = identifier & "." & term.o
+                identifier = identifier & "." & term.Term
                 term.Identifier = identifier
                 If Not term.IsResolved() Then
                     ' A term after a namespace is looked up by its full dotted identifier. A term
@@ -461,7 +461,7 @@ CheckForCollection:
             If term.Index = 2 AndAlso identifier.ToUpper Like "MY.WEBSERVICES.*" Then
                 For Each webReferenceFile As VBFile In Project.WebReferenceVBFiles
                     For Each webServiceClass As ClassLine In webReferenceFile.ClassLines.Contents
-                        If webServiceClass.Name.Value.ToUpper = term.o.ToUpper Then
+                        If webServiceClass.Name.Value.ToUpper = term.Term.ToUpper Then
                             term.Definition = webServiceClass.Name
                             term.ResolutionType = ResolutionType.WEB_SERVICE_CLASS
                             Exit Sub
@@ -507,14 +507,14 @@ CheckForCollection:
     ''' </summary>
     Private Function ResolveTermBruteForce(ByVal term As Term) As Boolean
         If term Is Nothing Then Return False
-        If term.o = "Me" OrElse term.o = "" Then Return False
-        If term.o = "MyBase" Then Return False
-        If term.o = "MyClass" Then Return False
+        If term.Term = "Me" OrElse term.Term = "" Then Return False
+        If term.Term = "MyBase" Then Return False
+        If term.Term = "MyClass" Then Return False
         Dim allIdentifiers As IdentifierIndexedCollection = term.Token.Project.AllIdentifiers
         ' The default member of this collection is used here as a containment test on the
         ' upper-case name.
-        If allIdentifiers(term.o.ToUpper) Then
-            Dim sameNamedIdentifiers As SameNamedIdentifierTokenCollection = CType(allIdentifiers.Item(term.o.ToUpper), SameNamedIdentifierTokenCollection)
+        If allIdentifiers.Contains(term.Term.ToUpper) Then
+            Dim sameNamedIdentifiers As SameNamedIdentifierTokenCollection = CType(allIdentifiers.Item(term.Term.ToUpper), SameNamedIdentifierTokenCollection)
             Dim filteredList As New SameNamedIdentifierTokenCollection
             Dim identifierToken As Token
             For Each identifierToken In sameNamedIdentifiers.Contents
@@ -548,7 +548,7 @@ CheckForCollection:
             Dim oldDefinition As IIdentifierDefinition
 Start:      If Not IsNothing(prevTerm) Then
                 ' Check for special cases 
-                Dim prevTermName As String = prevTerm.o.ToUpper()
+                Dim prevTermName As String = prevTerm.Term.ToUpper()
                 Dim doIncludePrivateMembers As Boolean = False
                 If prevTermName = "ME" OrElse prevTermName = "MYBASE" OrElse prevTermName = "MYCLASS" Then
                     doIncludePrivateMembers = True
@@ -636,7 +636,7 @@ Start:      If Not IsNothing(prevTerm) Then
             Dim leadingTerm As Term = FirstTerm()
             If leadingTerm.IsResolved() Then Exit Sub
 
-            Dim termName As String = leadingTerm.o.ToUpper()
+            Dim termName As String = leadingTerm.Term.ToUpper()
             Dim usedEventHandlerAlready As Boolean = False
 ' Only the namespace cache lookup and the Select below use termName. The other lookups read
 ' leadingTerm.o, which keeps the "EventHandler" suffix after the retry.
@@ -647,7 +647,7 @@ Start:      If leadingTerm.PopulateFromNamespaceCache(termName) Then Exit Sub
             Else
                 ' An empty first term is resolved from the expression before it. Its failure skips
                 ' the remaining lookups.
-                If leadingTerm.o.Length = 0 Then
+                If leadingTerm.Term.Length = 0 Then
                     If ResolveBlankFirstTerm(leadingTerm) Then Exit Sub
                     GoTo DoneWithSpecialCases
                 End If
@@ -702,7 +702,7 @@ Start:      If leadingTerm.PopulateFromNamespaceCache(termName) Then Exit Sub
             If Not isRecursive AndAlso ResolveTermBruteForce(leadingTerm) Then Exit Sub
 DoneWithSpecialCases:
             If tryQualifyingWithImports AndAlso Not isRecursive Then
-                Project.RaiseConversionEvent(ConversionEventType.CannotResolveFirstTerm, leadingTerm, Nothing, "First Term " & leadingTerm.o & " Not Resolved")
+                Project.RaiseConversionEvent(ConversionEventType.CannotResolveFirstTerm, leadingTerm, Nothing, "First Term " & leadingTerm.Term & " Not Resolved")
             End If
         Catch ex As Exception
             HandleException(Project, ex)
@@ -749,11 +749,11 @@ DoneWithSpecialCases:
     Private Function ResolveFirstTermImportedNamespaces( _
         ByVal term As Term _
         ) As Boolean
-        Dim namespaceString As String = term.o.ToUpper()
+        Dim namespaceString As String = term.Term.ToUpper()
         Dim importDefinition As String
         Dim asm As AssemblyReference
         For Each importDefinition In File.AllImportDefinitions
-            namespaceString = importDefinition & "." & term.o
+            namespaceString = importDefinition & "." & term.Term
             For Each asm In Project.References.Contents
                 If Not IsNothing(asm) AndAlso Not IsNothing(asm.Assembly) AndAlso Not IsNothing(asm.Assembly.Namespaces) Then
                     If asm.Assembly.Namespaces.ContainsKey(namespaceString.ToUpper) Then
@@ -789,13 +789,13 @@ DoneWithSpecialCases:
             End If
         Next
         For Each n In LogicalLine.ContainingNamespaces
-            If Not IsNothing(n) AndAlso n.Classes(term.o.ToUpper()) Then
-                identifier = (CType(n.Classes.Item(term.o.ToUpper()), ClassLine)).Name
+            If Not IsNothing(n) AndAlso n.Classes(term.Term.ToUpper()) Then
+                identifier = (CType(n.Classes.Item(term.Term.ToUpper()), ClassLine)).Name
                 If term.CanAssignDefinition(identifier) Then
                     term.Definition = identifier
                     term.ResolutionType = ResolutionType.CONTAINING_NAMESPACE_CLASS
-                    If ShouldCorrectSpelling(identifier.Value, term.o.ToUpper()) Then
-                        term.o = identifier.Value
+                    If ShouldCorrectSpelling(identifier.Value, term.Term.ToUpper()) Then
+                        term.Term = identifier.Value
                     End If
                     Return True
                 End If
@@ -811,7 +811,7 @@ DoneWithSpecialCases:
         For Each containingLine As LogicalLine In LogicalLine.ContainingLines
             If containingLine.IsWithLine() Then
                 Dim withLine As WithLine = DirectCast(containingLine, WithLine)
-                If withLine.WithVariableName.ToUpper = term.o.ToUpper AndAlso IsNothing(withLine.Expression()) = False Then
+                If withLine.WithVariableName.ToUpper = term.Term.ToUpper AndAlso IsNothing(withLine.Expression()) = False Then
                     Dim withDefinition As IIdentifierDefinition = withLine.Expression().TypeDefinition()
                     If term.CanAssignDefinition(withDefinition) Then
                         term.ResolutionType = ResolutionType.WITH_VARIABLE
@@ -824,7 +824,7 @@ DoneWithSpecialCases:
             If containingLine.IsForEachLine() Then
                 Dim forEachLine As ForEachLine = DirectCast(containingLine, ForEachLine)
                 If Not IsNothing(forEachLine.LoopControlVariableDef()) Then
-                    If DirectCast(forEachLine.LoopControlVariableDef.Name, IdentifierToken).Value.ToUpper = term.o.ToUpper Then
+                    If DirectCast(forEachLine.LoopControlVariableDef.Name, IdentifierToken).Value.ToUpper = term.Term.ToUpper Then
                         term.ResolutionType = ResolutionType.FOREACH_VARIABLE
                         term.Definition = forEachLine.LoopControlVariableDef().Name()
                         Return True
@@ -844,7 +844,7 @@ DoneWithSpecialCases:
                 Dim namedAggregateLogicalLine As NamedAggregrateLogicalLine = DirectCast(containingLine, NamedAggregrateLogicalLine)
                 ' A match on the enclosing type's name sets the definition but does not return.
                 ' Checks on this line and on outer lines can still replace it.
-                If DirectCast(namedAggregateLogicalLine.Name, IdentifierToken).Value.ToUpper = term.o.ToUpper AndAlso Me.IsTypeNameToken() Then
+                If DirectCast(namedAggregateLogicalLine.Name, IdentifierToken).Value.ToUpper = term.Term.ToUpper AndAlso Me.IsTypeNameToken() Then
                     If namedAggregateLogicalLine.Name.IsTypeNameToken() Then
                         term.Definition = namedAggregateLogicalLine.Name
                         term.ResolutionType = ResolutionType.CONTAINING_NAME
@@ -852,10 +852,10 @@ DoneWithSpecialCases:
                 End If
 
                 ' Me, MyBase and MyClass never match an argument name.
-                If term.o.ToUpper <> "ME" AndAlso term.o.ToUpper <> "MYBASE" AndAlso term.o.ToUpper <> "MYCLASS" Then
+                If term.Term.ToUpper <> "ME" AndAlso term.Term.ToUpper <> "MYBASE" AndAlso term.Term.ToUpper <> "MYCLASS" Then
                     Dim argumentDefinition As ArgumentDefinition
                     For Each argumentDefinition In namedAggregateLogicalLine.Arguments.Contents
-                        If IdentifierMatch(argumentDefinition.Name.Value, term.o.ToUpper()) AndAlso term.CanAssignDefinition(DirectCast(argumentDefinition.Name, IIdentifierDefinition)) = True Then
+                        If IdentifierMatch(argumentDefinition.Name.Value, term.Term.ToUpper()) AndAlso term.CanAssignDefinition(DirectCast(argumentDefinition.Name, IIdentifierDefinition)) = True Then
                             term.Definition = DirectCast(argumentDefinition.Name, IIdentifierDefinition)
                             term.ResolutionType = ResolutionType.ARGUMENT
                             Return True
@@ -889,7 +889,7 @@ DoneWithSpecialCases:
         If Not IsNothing(startingLogicalLine) AndAlso startingLogicalLine.IsForEachLine() Then
             Dim forEachLine As ForEachLine = DirectCast(startingLogicalLine, ForEachLine)
             If Not IsNothing(forEachLine.LoopControlVariableDef()) Then
-                If DirectCast(forEachLine.LoopControlVariableDef.Name, IdentifierToken).Value.ToUpper = term.o.ToUpper Then
+                If DirectCast(forEachLine.LoopControlVariableDef.Name, IdentifierToken).Value.ToUpper = term.Term.ToUpper Then
                     If term.CanAssignDefinition(forEachLine.LoopControlVariableDef().Name()) Then
                         term.Definition = forEachLine.LoopControlVariableDef().Name()
                         term.ResolutionType = ResolutionType.FOREACH_VARIABLE
@@ -972,7 +972,7 @@ DoneWithSpecialCases:
     End Sub
 
     Private Function ResolveFirstTermToProjectRootNamespace() As Boolean
-        If Not IsNothing(Project) AndAlso Not IsNothing(Project.RootNamespace) AndAlso FirstTerm().o.ToUpper = Project.RootNamespace.ToUpper Then
+        If Not IsNothing(Project) AndAlso Not IsNothing(Project.RootNamespace) AndAlso FirstTerm().Term.ToUpper = Project.RootNamespace.ToUpper Then
             FirstTerm.IsNamespace = True
             FirstTerm.ResolutionType = ResolutionType.ROOT_NAMESPACE
             Return True
@@ -1029,12 +1029,12 @@ DoneWithSpecialCases:
         )
         Try
             If term.IsResolved Then Exit Sub
-            Dim termString As String = term.o.ToUpper()
+            Dim termString As String = term.Term.ToUpper()
 
             ' See if it is defined in this black box.
             If Project.Identifiers(term, Project.RootNamespace) Then Exit Sub
             If tryQualifyingWithImports Then
-                Project.RaiseConversionEvent(ConversionEventType.CannotResolveFirstTerm, term, Nothing, "First Term from Root Namespace " & term.o & " Not Resolved")
+                Project.RaiseConversionEvent(ConversionEventType.CannotResolveFirstTerm, term, Nothing, "First Term from Root Namespace " & term.Term & " Not Resolved")
             End If
         Catch ex As Exception
             HandleException(Project, ex)

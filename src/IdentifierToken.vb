@@ -24,7 +24,7 @@ Public MustInherit Class IdentifierToken
     '********************************************************************************************
     'Returns the arguments of the logical line that contains this token
     '********************************************************************************************
-    Public Overridable ReadOnly Property Arguments() As ArgumentDefinitionCollection
+    Public Overridable ReadOnly Property Arguments() As ArgumentDefinitionCollection Implements IIdentifierDefinition.Arguments
         Get
             If LogicalLine.IsNamedAggregateLogicalLine Then
                 Return CType(LogicalLine, NamedAggregrateLogicalLine).Arguments
@@ -36,7 +36,7 @@ Public MustInherit Class IdentifierToken
         End Get
     End Property
 
-    Public Property References() As TermCollection
+    Public Property References() As TermCollection Implements IIdentifierDefinition.References
         Get
             ' The collection is created lazily, so the getter never returns Nothing. If Nothing is
             ' assigned through the setter, the next read creates a fresh empty collection.
@@ -54,7 +54,7 @@ Public MustInherit Class IdentifierToken
     '********************************************************************************************
     'Returns true if this is a token that defines a type name and false otherwise
     '********************************************************************************************
-    Public Overridable Function IsTypeDefinition() As Boolean
+    Public Overridable Function IsTypeDefinition() As Boolean Implements IIdentifierDefinition.IsTypeDefinition
 
       Dim bReturn As Boolean = False
 
@@ -66,11 +66,11 @@ Public MustInherit Class IdentifierToken
     '********************************************************************************************
     'Returns true if this token is a name of a Default property
     '********************************************************************************************
-    Public Function IsDefaultProperty() As Boolean
+    Public Function IsDefaultProperty() As Boolean Implements IIdentifierDefinition.IsDefaultProperty
         If IsPropertyNameToken() Then
             ' This relies on IsPropertyNameToken being true only for a PropertyNameToken whose
             ' line is a PropertyLine. Otherwise one of these casts throws.
-            If CType(CType(CType(Me, PropertyNameToken).LogicalLine, PropertyLine).Modifiers, ModifierCollection).IsDefault Then
+            If CType(CType(CType(Me, PropertyNameToken).LogicalLine, PropertyLine).Modifiers, ModifierTokenCollection).IsDefault Then
                 Return True
             Else
                 Return False
@@ -98,7 +98,7 @@ Public MustInherit Class IdentifierToken
     'Returns the type of this token if it is an IdentifierToken and its type is a TypeDefinition
     'and the TypeDefinition contains a default property
     '********************************************************************************************
-    Public Overridable Function DefaultPropertyType() As IIdentifierDefinition
+    Public Overridable Function DefaultPropertyType() As IIdentifierDefinition Implements IIdentifierDefinition.DefaultPropertyType
       Return Nothing
 
     End Function
@@ -135,7 +135,7 @@ Public MustInherit Class IdentifierToken
     '********************************************************************************************
     'Returns true if this is a token that defines a class name and false otherwise
     '********************************************************************************************
-    Public Overrides Function IsClassNameToken() As Boolean
+    Public Overrides Function IsClassNameToken() As Boolean Implements IIdentifierDefinition.IsClassNameToken
         Dim bReturn As Boolean
 
         bReturn = MyBase.IsClassNameToken()
@@ -176,9 +176,9 @@ Public MustInherit Class IdentifierToken
           If Counter = startingTerm Then
             ' The first term is taken without a separator so that the result never starts with a
             ' dot.
-            sTemp = CType( Terms.Item( Counter ), Term ).o
+            sTemp = CType( Terms.Item( Counter ), Term ).Term
           Else
-                sTemp = sTemp & "." & CType(Terms.Item(Counter), Term).o
+                sTemp = sTemp & "." & CType(Terms.Item(Counter), Term).Term
           End If
 
         Next Counter
@@ -196,7 +196,7 @@ Public MustInherit Class IdentifierToken
   Public ReadOnly Property IsWithMemberToken() As Boolean
       Get
             ' Check that the first term contents is a blank.
-            If CType(CType(Terms.Item(0), Term).o, String) = "" Then
+            If CType(CType(Terms.Item(0), Term).Term, String) = "" Then
                 ' An empty first term marks a member written with a leading dot inside a With
                 ' block.
                 Return True
@@ -287,7 +287,7 @@ Public MustInherit Class IdentifierToken
   'Return values
   '    returns the Terms variable
   '********************************************************************************************
-  Public Property Terms() As TermCollection
+  Public Property Terms() As TermCollection Implements IIdentifierDefinition.Terms
     Get
       Return m_Terms
     End Get
@@ -384,7 +384,7 @@ Public MustInherit Class IdentifierToken
   'serves to identify this token instance as an instance of the VariableNameToken class.  Do
   '    not change this line or you will lose naming function and overriding ability
   '********************************************************************************************
-  Public Overrides Function IsVariableNameToken() As Boolean
+  Public Overrides Function IsVariableNameToken() As Boolean Implements IIdentifierDefinition.IsVariableNameToken
     Dim bReturn As Boolean
 
     bReturn = MyBase.IsVariableNameToken
@@ -394,7 +394,7 @@ Public MustInherit Class IdentifierToken
   '********************************************************************************************
   'returns the module name for this token
   '********************************************************************************************
-  Public ReadOnly Property ModuleName() As String
+  Public ReadOnly Property ModuleName() As String Implements IIdentifierDefinition.ModuleName
       Get
             Dim ln As LogicalLine
             Dim sReturn As String = ""
@@ -418,25 +418,25 @@ Public MustInherit Class IdentifierToken
   '********************************************************************************************
   'returns a boolean variable indicating if this IdentifierToken is a MethodNameToken
   '********************************************************************************************
-  Public Function IsMethod() As Boolean
+  Public Function IsMethod() As Boolean Implements IIdentifierDefinition.IsMethod
     Return IsMethodNameToken()
   End Function
   '********************************************************************************************
   'returns a boolean variable indicating if this IdentifierToken is a PropertyNameToken
   '********************************************************************************************
-  Public Function IsProperty() As Boolean
+  Public Function IsProperty() As Boolean Implements IIdentifierDefinition.IsProperty
     Return IsPropertyNameToken()
   End Function
   '********************************************************************************************
   'returns a boolean variable indicating if this IdentifierToken is a VariableNameToken
   '********************************************************************************************
-  Public Function IsVariable() As Boolean
+  Public Function IsVariable() As Boolean Implements IIdentifierDefinition.IsVariable
     Return IsVariableNameToken()
   End Function
   '********************************************************************************************
   'returns a boolean variable indicating if this IdentifierToken is unknown
   '********************************************************************************************
-  Public Function IsUnknown() As Boolean
+  Public Function IsUnknown() As Boolean Implements IIdentifierDefinition.IsUnknown
       Dim bReturn As Boolean = False
 
       Return bReturn
@@ -446,7 +446,7 @@ Public MustInherit Class IdentifierToken
   '  RoutineNameToken class.  Do not
   'change this line or you will lose naming function and overriding ability
   '********************************************************************************************
-  Public Overrides Function IsRoutineNameToken() As Boolean
+  Public Overrides Function IsRoutineNameToken() As Boolean Implements IIdentifierDefinition.IsRoutineNameToken
     Dim bReturn As Boolean
 
     bReturn = MyBase.IsRoutineNameToken
@@ -495,7 +495,7 @@ Public MustInherit Class IdentifierToken
     Get
       ' VB identifiers are case-insensitive, so the term text is uppercased once here and compared
       ' against uppercased names below.
-      Dim s As String = term.o.ToUpper()
+      Dim s As String = term.Term.ToUpper()
       Dim ln As LogicalLine
             Dim lnA As NamedAggregrateLogicalLine
             Dim cArguments As ArgumentDefinitionCollection
@@ -523,7 +523,7 @@ Public MustInherit Class IdentifierToken
             For Each ln In lnAggregate
 
                 ' try each containing aggregate line
-                If CType(ln, AggregateLogicalLine).Identifiers.Item(term, "") Then
+                If CType(ln, AggregateLogicalLine).Identifiers.ResolveTerm(term, "") Then
                     ' This path sets only ResolutionType. Definition is not assigned here.
                     term.ResolutionType = ModResolutionTypes.ResolutionType.CONTAINING_IDENTIFIER
                     Return True
@@ -579,7 +579,7 @@ Public MustInherit Class IdentifierToken
   '  Description function
   '    Returns a string containing the description of this token
   '********************************************************************************************
-  Public Overrides Function Description() As String
+  Public Overrides Function Description() As String Implements IIdentifierDefinition.Description
     Return MyBase.Description
   End Function
 
@@ -596,7 +596,7 @@ Public MustInherit Class IdentifierToken
   Overridable Function TargetLanguageEventHandler( _
                                           ByVal delegateTokens As DelegateTokenCollection, _
                                           Optional ByVal qualifier As String = "" _
-                                          ) As String
+                                          ) As String Implements IIdentifierDefinition.TargetLanguageEventHandler
     Return ""
 
   End Function
@@ -609,7 +609,7 @@ Public MustInherit Class IdentifierToken
   'Returns:
   '   Reference to the SameNamedMethods collection of the constructors
   '********************************************************************************************
-  Function Constructors() As SameNamedMethods
+  Function Constructors() As SameNamedMethods Implements IIdentifierDefinition.Constructors
 
         ' Any exception is reported and turned into an empty "New" collection, so callers always
         ' receive a collection and never Nothing.
@@ -630,7 +630,7 @@ Public MustInherit Class IdentifierToken
   '********************************************************************************************
   'ImplementsCollectionInterface method
   '********************************************************************************************
-  Public Function ImplementsCollectionInterface() As Boolean
+  Public Function ImplementsCollectionInterface() As Boolean Implements IIdentifierDefinition.ImplementsCollectionInterface
     If Me.IsArgumentNameToken Then
       ' Any failure along the Definition.Type.Type chain, for example a Nothing link, is ignored
       ' and the check falls through to the class-name test.
@@ -651,7 +651,7 @@ Public MustInherit Class IdentifierToken
   'serves to identify this token instance as an instance of the ArgumentNameToken class.  Do
   '    not change this line or you will lose naming function and overriding ability
   '********************************************************************************************
-  Public Overrides Function IsArgumentNameToken() As Boolean
+  Public Overrides Function IsArgumentNameToken() As Boolean Implements IIdentifierDefinition.IsArgumentNameToken
     Dim bReturn As Boolean
 
     bReturn = False
@@ -659,7 +659,7 @@ Public MustInherit Class IdentifierToken
     Return bReturn
   End Function
 
-    Public Overridable Function IsStruct() As Boolean
+    Public Overridable Function IsStruct() As Boolean Implements IIdentifierDefinition.IsStruct
         Dim bReturn As Boolean = False
 
         Return bReturn
@@ -681,7 +681,7 @@ Public MustInherit Class IdentifierToken
         ' empty when none match.
         For Each t In Terms.Contents
             ' match string (caseless)
-            If t.o.ToUpper = s.ToUpper Then coll.Add(t)
+            If t.Term.ToUpper = s.ToUpper Then coll.Add(t)
         Next
 
         ' return collection
@@ -717,7 +717,7 @@ Public MustInherit Class IdentifierToken
    '********************************************************************************************
    'IsIndexable function
    '********************************************************************************************
-   Public Function IsIndexable() As Boolean
+   Public Function IsIndexable() As Boolean Implements IIdentifierDefinition.IsIndexable
       ' A token can be indexed when it is an array or its type has a default property.
       If IsArray OrElse IsTypeWithDefaultProperty Then
             Return True
@@ -728,7 +728,7 @@ Public MustInherit Class IdentifierToken
   '********************************************************************************************
   'returns true if this is an external object
   '********************************************************************************************
-  Public Overrides Function IsExternalObject() As Boolean
+  Public Overrides Function IsExternalObject() As Boolean Implements IIdentifierDefinition.IsExternalObject
     Dim bReturn As Boolean
 
         bReturn = False
@@ -740,7 +740,7 @@ Public MustInherit Class IdentifierToken
     '   TypeNameToken class.  Do not
     'change this line or you will lose naming function and overriding ability
     '********************************************************************************************
-    Public Overrides Function IsTypeNameToken() As Boolean
+    Public Overrides Function IsTypeNameToken() As Boolean Implements IIdentifierDefinition.IsTypeNameToken
         Dim bReturn As Boolean
 
         bReturn = MyBase.IsTypeNameToken
@@ -753,7 +753,7 @@ Public MustInherit Class IdentifierToken
     '   SubNameToken class.  Do not
     'change this line or you will lose naming function and overriding ability
     '********************************************************************************************
-    Public Overrides Function IsSubNameToken() As Boolean
+    Public Overrides Function IsSubNameToken() As Boolean Implements IIdentifierDefinition.IsSubNameToken
         Dim bReturn As Boolean
 
         bReturn = MyBase.IsSubNameToken
@@ -761,20 +761,20 @@ Public MustInherit Class IdentifierToken
         Return bReturn
     End Function
 
-    Public Overridable Function IsShared() As Boolean
+    Public Overridable Function IsShared() As Boolean Implements IIdentifierDefinition.IsShared
         Dim bReturn As Boolean = False
 
         Return bReturn
     End Function
 
-    Public Function IsField() As Boolean
+    Public Function IsField() As Boolean Implements IIdentifierDefinition.IsField
         Dim bReturn As Boolean = False
 
         Return bReturn
     End Function
 
 
-  Public Overridable Function DefaultPropertyName() As String
+  Public Overridable Function DefaultPropertyName() As String Implements IIdentifierDefinition.DefaultPropertyName
       ' Any exception, or a line that is not a class line, yields "". An empty string therefore
       ' means no default property name.
       Try
@@ -791,7 +791,7 @@ Public MustInherit Class IdentifierToken
       End Try
   End Function
 
-    Public Overridable Function IsEnum() As Boolean
+    Public Overridable Function IsEnum() As Boolean Implements IIdentifierDefinition.IsEnum
         Dim bReturn As Boolean = False
 
         Return bReturn

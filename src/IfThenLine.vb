@@ -61,9 +61,9 @@ Public NotInheritable Class IfThenLine
         Dim st, nst As Integer 'Starting token of the If...Then; next token after the Then
         ' Cleared first so that a failed parse leaves no condition from an earlier call.
         Me.Condition = Nothing
-        st = Me.Tokens.IndexOfTokenType(GetType(IfToken))
+        st = Me.Tokens.IndexOfFirstTokenType(GetType(IfToken))
         If st = -1 Then Return False
-        nst = Me.Tokens.IndexOfTokenType(GetType(ThenToken))
+        nst = Me.Tokens.IndexOfFirstTokenType(GetType(ThenToken))
         If nst = -1 Then
             'This is a straight If...Then with no embedded Stmt
             'In this case, the "Then" keyword may not be present

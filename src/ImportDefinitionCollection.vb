@@ -16,7 +16,7 @@ Public NotInheritable Class ImportDefinitionCollection
         Dim startPos, nextStartPos As Integer, t As Token
         For startPos = startIndex To endIndex
             t = DirectCast(line.Tokens.Contents(startPos), Token)
-            nextStartPos = line.Tokens.IndexOfTokenType(GetType(CommaToken), startPos)
+            nextStartPos = line.Tokens.IndexOfFirstTokenType(GetType(CommaToken), startPos)
             ' With no comma left, the last clause runs to endIndex.
             If nextStartPos = -1 Then nextStartPos = endIndex + 1
             Me.Add(New ImportDefinition(line, startPos, nextStartPos - 1))
@@ -36,7 +36,7 @@ Public NotInheritable Class ImportDefinitionCollection
             For Each obj As ImportDefinition In Me.Contents
                 Dim aliasName As ImportAliasNameToken = obj.AliasName
                 If aliasName IsNot Nothing Then
-                    If aliasName.Value.ToUpper = firstTerm.o.ToUpper Then
+                    If aliasName.Value.ToUpper = firstTerm.Term.ToUpper Then
                         Dim newTypeName As String
                         ' The alias prefix is replaced by the full type name. With alias IO for
                         ' System.IO, "IO.File" becomes "System.IO" & ".File".

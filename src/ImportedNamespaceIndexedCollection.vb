@@ -7,7 +7,7 @@ Public NotInheritable Class ImportedNamespaceIndexedCollection
     Public Overloads Sub Add(ByVal nameSpaceName As String)
         ' A name already present is skipped, so each namespace is stored once, keyed by its own
         ' name.
-        If Me.Item(nameSpaceName) Then Return
+        If Me.Contains(nameSpaceName) Then Return
         Me.Add(nameSpaceName, nameSpaceName)
     End Sub
 End Class

@@ -37,7 +37,7 @@ Public NotInheritable Class InterfaceNameToken
     Public Overrides ReadOnly Property ResolveTerm(ByVal term As Term, Optional ByVal identifier As String = "", Optional ByVal includeProtected As Boolean = False) As Boolean
         Get
 
-            Dim i As IIdentifier
+            Dim i As IIdentifierDefinition
             Dim iir As IdentifierReferenceToken
 
             Try

@@ -1546,9 +1546,10 @@ Public MustInherit Class LogicalLine
                     '  via normal control flow.
                     If stackLevel = 0 Then
                         ' At this line's own level these lines begin another branch of the
-                        ' enclosing block, which other control flow can reach, so marking stops
-                        ' before them.
+                        ' enclosing block (a Case of a Select among them), which other control
+                        ' flow can reach, so marking stops before them.
                         If nextLine.IsCatchLine OrElse
+                                nextLine.IsCaseLine OrElse
                                 nextLine.IsLabelLine OrElse
                                 nextLine.IsElseLineAbstract OrElse
                                 nextLine.IsFinallyLine Then

@@ -67,7 +67,7 @@ Public NotInheritable Class LoopLine
         Dim untilIndex As Integer
         Dim endLlt As Token
         UntilCondition = Nothing
-        whileIndex = Me.Index(GetType(WhileToken))
+        whileIndex = Me.IndexOfFirstTokenType(GetType(WhileToken))
         endLlt = Me.LastLogicalToken
         ' With no last logical token the line fails to parse.
         If IsNothing(endLlt) Then Return False
@@ -78,7 +78,7 @@ Public NotInheritable Class LoopLine
                     endLlt.LogicalLineIndex)
             Return True
         End If
-        untilIndex = Me.Index(GetType(UntilToken))
+        untilIndex = Me.IndexOfFirstTokenType(GetType(UntilToken))
         If untilIndex <> -1 Then
             UntilCondition = New LogicalTokenCollection(Me.Tokens, untilIndex + 1, _
                     endLlt.LogicalLineIndex)

@@ -65,15 +65,15 @@ Public NotInheritable Class VBDefinitionProblemUntypedConstant
     ''' Untyped declarations are reported both as conversion problems and as performance problems,
     ''' which is why both interfaces are implemented.
     ''' </summary>
-    Public Overrides Function IsPerformanceProblem() As Boolean
+    Public Overrides Function IsPerformanceProblem() As Boolean Implements IPerformanceProblem.IsPerformanceProblem
         IsPerformanceProblem = True
     End Function
 
-    Public Function LongDescription() As String
+    Public Function LongDescription() As String Implements IPerformanceProblem.LongDescription
         LongDescription = "Constant is Untyped.  To increase performance, explicitly declare the type of the constant."
     End Function
 
-    Public Function ShortDescription() As String
+    Public Function ShortDescription() As String Implements IPerformanceProblem.ShortDescription
         ShortDescription = "Untyped Constant"
     End Function
 
@@ -105,15 +105,15 @@ Public NotInheritable Class VBDefinitionProblemUntypedVariable
         SuggestedAction = "Declare the variable type."
     End Function
 
-    Public Overrides Function IsPerformanceProblem() As Boolean
+    Public Overrides Function IsPerformanceProblem() As Boolean Implements IPerformanceProblem.IsPerformanceProblem
         IsPerformanceProblem = True
     End Function
 
-    Public Function LongDescription() As String
+    Public Function LongDescription() As String Implements IPerformanceProblem.LongDescription
         LongDescription = "Variable is Untyped.  To increase performance, explicitly declare the type of the variable."
     End Function
 
-    Public Function ShortDescription() As String
+    Public Function ShortDescription() As String Implements IPerformanceProblem.ShortDescription
         ShortDescription = "Untyped Variable"
     End Function
 
@@ -145,15 +145,15 @@ Public NotInheritable Class VBDefinitionProblemUntypedArgument
         SuggestedAction = "Declare the argument type."
     End Function
 
-    Public Overrides Function IsPerformanceProblem() As Boolean
+    Public Overrides Function IsPerformanceProblem() As Boolean Implements IPerformanceProblem.IsPerformanceProblem
         IsPerformanceProblem = True
     End Function
 
-    Public Function LongDescription() As String
+    Public Function LongDescription() As String Implements IPerformanceProblem.LongDescription
         LongDescription = "Argument is Untyped.  To increase performance, explicitly declare the type of the argument."
     End Function
 
-    Public Function ShortDescription() As String
+    Public Function ShortDescription() As String Implements IPerformanceProblem.ShortDescription
         ShortDescription = "Untyped Argument"
     End Function
 

@@ -191,7 +191,7 @@ Public MustInherit Class NamedAggregrateLogicalLine : Inherits AggregateLogicalL
         End If
 
         ' get starting point for name
-        typeNameIndex = Me.Item(Me.IdentifyingTokenType)
+        typeNameIndex = Me.IndexOfFirstTokenType(Me.IdentifyingTokenType)
         ' -1 means the identifying keyword is not on the line.
         If typeNameIndex = -1 Then Return False
 
@@ -247,7 +247,7 @@ Public MustInherit Class NamedAggregrateLogicalLine : Inherits AggregateLogicalL
         Me.Arguments = Nothing
         ' With no left parenthesis, rightParenIndex stays 0, so any As token found below counts as
         ' a return type.
-        leftParenIndex = Me.Item(GetType(LeftParenToken))
+        leftParenIndex = Me.IndexOfFirstTokenType(GetType(LeftParenToken))
         rightParenIndex = 0
         If leftParenIndex <> -1 Then
             rightParenIndex = CType(Me.Tokens.Contents(leftParenIndex), LeftParenToken).MatchingRightParenToken.LogicalLineIndex
@@ -349,7 +349,7 @@ G3:
             If project.IsVS2005 Then
                 bOK = False
 
-            ElseIf Me.Name.FullyQualifiedName.ToUpper = project.StartupObject.ToUpper AndAlso Not Me.Identifiers("MAIN") Then
+            ElseIf Me.Name.FullyQualifiedName.ToUpper = project.StartupObject.ToUpper AndAlso Not Me.Identifiers.Contains("MAIN") Then
                 bOK = True
             End If
 
@@ -404,7 +404,7 @@ G3:
     Public Function IsNameDifferentFromInterfaceName() As Boolean
         Dim ir As IdentifierReferenceToken
         For Each ir In Me.Implements.Contents
-            If ir.LastTerm.o.ToUpper <> CType(Me.Name, IdentifierToken).Value.ToUpper Then
+            If ir.LastTerm.Term.ToUpper <> CType(Me.Name, IdentifierToken).Value.ToUpper Then
                 Return True
             End If
         Next

@@ -36,7 +36,7 @@ Public NotInheritable Class NamespaceNameToken
                 If MyBase.ResolveTerm(term, identifier, includeProtected) Then Return True
 
                 'Go thru the NamespacesNameCollection Project property
-                Dim n As NamespaceLineCollection = Project.Namespaces(Me.Value)
+                Dim n As NamespaceLineCollection = Project.Namespaces.Item(Me.Value)
                 ' A name with no registered Namespace lines cannot resolve.
                 If n Is Nothing Then Return False
 

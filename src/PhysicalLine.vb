@@ -32,7 +32,7 @@ Public NotInheritable Class PhysicalLine
     ' find it.
     Text = RTrim(line)
     File = vbFile
-    LineNumber = lineNumber
+    Me.LineNumber = lineNumber
   End Sub
 
   Public Overrides Function ToString() As String
@@ -487,7 +487,7 @@ Public NotInheritable Class PhysicalLine
   Private Function FinishLogicalLine(ByVal l As LogicalLine, Optional ByVal raiseErrorEvents As Boolean = True) As LogicalLine
     ' Calls the UndefinedLine default member with raiseErrorEvents to get the classified logical
     ' line.
-    Dim logical As LogicalLine = DirectCast(l, UndefinedLine)(raiseErrorEvents)
+    Dim logical As LogicalLine = DirectCast(l, UndefinedLine).ClassifyLine(raiseErrorEvents)
     ' The token collection is pointed at the classified line, so its tokens refer to the line that
     ' is kept.
     l.Tokens.Line = logical 'keeps the line alive.

@@ -53,7 +53,7 @@ Public NotInheritable Class PropertyGetLine
     Protected Overrides Function Parse() As Boolean
         Dim getIndex As Integer
 
-        getIndex = Me(GetType(GetToken))
+        getIndex = Me.IndexOfFirstTokenType(GetType(GetToken))
         If getIndex = -1 Then
             Return False
         End If

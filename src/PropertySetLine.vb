@@ -116,7 +116,7 @@ Public NotInheritable Class PropertySetLine
         Dim typeIndex As Integer
         Dim nameIndex As Integer
 
-        setIndex = Me(GetType(SetToken))
+        setIndex = Me.IndexOfFirstTokenType(GetType(SetToken))
         If setIndex = -1 Then
             Return False
         End If

@@ -16,7 +16,7 @@ Public NotInheritable Class ResolutionError
     ''' </summary>
     Public Sub SetFirstTermError(ByVal term As Term)
         ErrorType = ResolutionErrorType.FirstTerm
-        Me.Term = term.o
+        Me.Term = term.Term
         LineNumber = term.LogicalLine.LineNumber
         LineText = term.LogicalLine.Text
     End Sub
@@ -29,9 +29,9 @@ Public NotInheritable Class ResolutionError
         ' unchanged.
         ErrorType = ResolutionErrorType.TermFromDefinition
         If term Is Nothing Then Exit Sub
-        Me.Term = term.o
+        Me.Term = term.Term
         If Not term.PreviousTerm Is Nothing Then
-            PrevTerm = term.PreviousTerm.o
+            PrevTerm = term.PreviousTerm.Term
             PrevTermResolutionType = term.PreviousTerm.ResolutionType
             If Not term.PreviousTerm.Definition Is Nothing Then
                 ' PrevTermDef is filled only when the previous term has a definition. Otherwise it
@@ -52,9 +52,9 @@ Public NotInheritable Class ResolutionError
         ' PrevTermDef is not filled here.
         Me.Identifier = identifier
         If term Is Nothing Then Exit Sub
-        Me.Term = term.o
+        Me.Term = term.Term
         If Not term.PreviousTerm Is Nothing Then
-            PrevTerm = term.PreviousTerm.o
+            PrevTerm = term.PreviousTerm.Term
             PrevTermResolutionType = term.PreviousTerm.ResolutionType
         End If
         If Not term.LogicalLine Is Nothing Then

@@ -180,7 +180,7 @@ Public NotInheritable Class RoutineCallLine
     ''' </summary>
     Public Function IsConstructorCall() As Boolean
         Try
-            If CType(Me.Expression.FirstToken, IdentifierToken).LastTerm.o.ToUpper = "NEW" Then
+            If CType(Me.Expression.FirstToken, IdentifierToken).LastTerm.Term.ToUpper = "NEW" Then
                 Return True
             End If
             Return False

@@ -288,7 +288,7 @@ Public MustInherit Class RoutineLineAbstract
         ' reference, e.g. "Implements IFoo.Bar" gives "Bar".
         If Me.IsNameDifferentFromInterfaceName Then
             Dim tt As IdentifierReferenceToken = DirectCast(Me.Implements(0), IdentifierReferenceToken)
-            Return tt.LastTerm.o
+            Return tt.LastTerm.Term
         Else
             Return DirectCast(Me.Name, IdentifierToken).ToTargetLanguage
         End If

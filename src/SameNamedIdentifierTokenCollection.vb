@@ -68,7 +68,7 @@ Public NotInheritable Class SameNamedIdentifierTokenCollection
 					End If
 				End If
 				' Names ending in "EventHandler" report success without setting Definition.
-				If term.o Like "*EventHandler" Then Return True
+				If term.Term Like "*EventHandler" Then Return True
 				If term.Token.IsTypeNameToken Then
 					' A type-name term binds only to a definition that is not a routine, variable
 					' or argument.

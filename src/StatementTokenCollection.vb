@@ -203,6 +203,16 @@ tryToString:
     End Function
 
     ''' <summary>
+    ''' The target text of this expression as a value for a receiver of type toType: unchanged when
+    ''' the types are compatible or unknown, otherwise cast to toType's target type.
+    ''' </summary>
+    Public Function ConvertToType(ByVal toType As IIdentifierDefinition) As String
+        Dim text As String = MyClass.ToTargetLanguage()
+        If toType Is Nothing OrElse TypesCompatible(Me.Type(), toType) Then Return text
+        Return "(" & toType.ToTargetLanguage() & ")(" & text & ")"
+    End Function
+
+    ''' <summary>
     ''' True only when the statement is exactly one integer literal token.
     ''' </summary>
     Public Function IsIntegerLiteral() As Boolean

@@ -666,9 +666,9 @@ Public NotInheritable Class TargetLine
 			tl2 = defaultsl.NextTargetLine
 		End If
            tlc.SetPrevNext()
-		tlc.First.PreviousTargetLine = tl1
+		CType(tlc.First, TargetLine).PreviousTargetLine = tl1
 		tl1.NextTargetLine = tlc.First
-		tlc.Last.NextTargetLine = tl2
+		CType(tlc.Last, TargetLine).NextTargetLine = tl2
 		tl2.PreviousTargetLine = tlc.Last
 	End Sub
 

@@ -154,7 +154,7 @@ Public NotInheritable Class TermCollection
             Return ""
         End If
 
-        Return CType(Contents(0), Term).o
+        Return CType(Contents(0), Term).Term
     End Function
 
     Public Function FirstTermStringUpperCase() As String
@@ -189,12 +189,12 @@ Public NotInheritable Class TermCollection
 
         Dim t As Term = CType(Contents(0), Term)
 
-        If t.o = "" Then
+        If t.Term = "" Then
             Return str
         End If
 
         ' In VS2005 projects the whole My expression is translated by MyConverter.
-        If t.o.ToUpper = "MY" AndAlso Me.Project.IsVS2005 Then
+        If t.Term.ToUpper = "MY" AndAlso Me.Project.IsVS2005 Then
             Return MyConverter.Convert(Me)
         End If
 
@@ -206,21 +206,21 @@ Public NotInheritable Class TermCollection
                     If Me.Token.IsIdentifierToken Then
                         Dim idt As IdentifierToken = CType(Me.Token, IdentifierToken)
                         If CType(Me.Token, IdentifierToken).ModuleName <> t.Definition.ModuleName Then
-                            str += t.Definition.ModuleName + "." + t.ToTargetLanguage
+                            str += t.Definition.ModuleName + "." + t(True)
                         Else
-                            str += t.ToTargetLanguage
+                            str += t(True)
                         End If
                     Else
-                        str += t.Definition.ModuleName + "." + t.ToTargetLanguage
+                        str += t.Definition.ModuleName + "." + t(True)
                     End If
                 Else
-                    str += t.ToTargetLanguage
+                    str += t(True)
                 End If
             Else
-                str += t.ToTargetLanguage
+                str += t(True)
             End If
         Else
-            str += t.ToTargetLanguage
+            str += t(True)
         End If
 
         ' ss records every part already written, so a module name that is already present is not
@@ -374,7 +374,7 @@ Public NotInheritable Class TermCollection
             If i = 0 Then
                 isFirst = True
             End If
-            If i = 2 AndAlso Me.Term(0).o.ToUpper = "MY" AndAlso Me.Term(1).o.ToUpper = "FORMS" Then
+            If i = 2 AndAlso Me.Term(0).Term.ToUpper = "MY" AndAlso Me.Term(1).Term.ToUpper = "FORMS" Then
                 isFirst = True
                 If startingIndex = 2 Then
                     s = ""

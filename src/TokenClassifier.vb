@@ -46,22 +46,22 @@ Public NotInheritable Class TokenClassifier
                     t.LogicalLineIndex = .LogicalLineIndex
                     Return t
                 End If
-                If New DecimalToken().Value(.Value) Then
+                If New DecimalToken().Match(.Value) Then
                     Return New DecimalToken(.LogicalLineTokenCollection, .LogicalLineIndex, .Value, .IsInAttribute)
                 End If
-                If New IntegerToken().Value(.Value) Then
+                If New IntegerToken().Match(.Value) Then
                     Return New IntegerToken(.LogicalLineTokenCollection, .LogicalLineIndex, .Value, .IsInAttribute)
                 End If
-                If New HexToken().Value(.Value) Then
+                If New HexToken().Match(.Value) Then
                     Return New HexToken(.LogicalLineTokenCollection, .LogicalLineIndex, .Value, .IsInAttribute)
                 End If
-                If New OctalToken().Value(.Value) Then
+                If New OctalToken().Match(.Value) Then
                     Return New OctalToken(.LogicalLineTokenCollection, .LogicalLineIndex, .Value, .IsInAttribute)
                 End If
-                If New DateToken().Value(.Value) Then
+                If New DateToken().Match(.Value) Then
                     Return New DateToken(.LogicalLineTokenCollection, .LogicalLineIndex, .Value, .IsInAttribute)
                 End If
-                If New FloatingPointToken().Value(.Value) Then
+                If New FloatingPointToken().Match(.Value) Then
                     Return New FloatingPointToken(.LogicalLineTokenCollection, .LogicalLineIndex, .Value, .IsInAttribute)
                 End If
                 If (.Value.ToUpper = "C" AndAlso Not IsNothing(.PrevLogicalToken) AndAlso _

@@ -87,7 +87,7 @@ Public MustInherit Class TypeLine
 
 		' The first left parenthesis on the line opens the generic parameter list. Without one,
 		' the type is not generic.
-		leftParenPos = Me(GetType(LeftParenToken), 0)
+		leftParenPos = Me.IndexOfFirstTokenType(GetType(LeftParenToken), 0)
 		If leftParenPos = -1 Then
 			Return True
 		End If

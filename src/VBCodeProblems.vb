@@ -232,10 +232,9 @@ Public MustInherit Class VBCodeProblem
     End Function
 
     ''' <summary>
-    ''' FileName is not part of IProblem. The report groups by it, and an empty name matches the
-    ''' starting value on each page.
+    ''' The report groups by FileName, and an empty name matches the starting value on each page.
     ''' </summary>
-    Public Overridable Function FileName() As String
+    Public Overridable Function FileName() As String Implements IProblem.FileName
         FileName = ""
     End Function
 

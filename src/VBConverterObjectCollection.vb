@@ -307,9 +307,9 @@ Public MustInherit Class VBConverterObjectCollection
     ''' <summary>
     ''' Default property, so coll(i) works. Unlike First through Tenth, an out-of-range i throws.
     ''' </summary>
-    Default Public ReadOnly Property Index(ByVal i As Integer) As Object
+    Default Public ReadOnly Property Item(ByVal i As Integer) As Object
         Get
-            Index = Me.Contents(i)
+            Item = Me.Contents(i)
         End Get
     End Property
 

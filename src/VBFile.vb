@@ -419,7 +419,7 @@ Public Class VBFile
             Dim logicalLine As LogicalLine
             Dim identifierToken As IdentifierToken
             For Each logicalLine In LogicalLines.Contents
-                For Each identifierToken In logicalLine(type).Contents
+                For Each identifierToken In logicalLine.AllTokensOfType(type).Contents
                     result.Add(identifierToken)
                 Next
             Next

@@ -44,7 +44,7 @@ Public Class VBProjectFile
     ''' Groups tokens by the fully qualified name of their logical line; the first token for a name
     ''' creates its group.
     ''' </summary>
-    Public Sub AddClassNameToken(ByVal t As ClassNameToken)
+    Public Sub AddClassNameToken(ByVal t As AggregateNameToken)
         Try
             Dim logicalLineName As String = t.LogicalLine().FullyQualifiedName
             If Not _classNameTokens.ContainsKey(logicalLineName) Then
@@ -59,7 +59,7 @@ Public Class VBProjectFile
     ''' When found, the stored collection itself is returned, so adding to it changes the index.
     ''' When not found, a new empty collection is returned, and adding to it changes nothing here.
     ''' </summary>
-    Public Function ClassNameTokensMatching(ByVal t As ClassNameToken) As TokenCollection
+    Public Function ClassNameTokensMatching(ByVal t As AggregateNameToken) As TokenCollection
         Try
             Dim logicalLineName As String
             logicalLineName = t.LogicalLine().FullyQualifiedName
@@ -1552,14 +1552,14 @@ Public Class VBProjectFile
                     t1 = identifierReferenceToken.Terms.Term(i)
                     t2 = identifierReferenceToken.Terms.Term(i + 1)
                     If t1.IsFormName AndAlso Not t2.IsShared() Then
-                        MarkFormAsNeedingDefaultInstance(t1.o)
+                        MarkFormAsNeedingDefaultInstance(t1.Term)
                         t1.NeedsDefaultInstanceAfter = True
                     End If
                 Next
                 If identifierReferenceToken.Value.ToUpper Like "MY.FORMS.*" Then
                     ' In My.Forms.Form1, term 0 is My, term 1 is Forms and term 2 is the form
                     ' name.
-                    Dim formName As String = identifierReferenceToken.Terms.Term(2).o
+                    Dim formName As String = identifierReferenceToken.Terms.Term(2).Term
                     identifierReferenceToken.Terms.Term(2).NeedsDefaultInstanceAfter = True
                     MarkFormAsNeedingDefaultInstance(formName)
                 End If
@@ -1602,14 +1602,14 @@ Public Class VBProjectFile
         iDefinition = CType(h.Terms(0), Term).Definition
         ' There are some weird cases where the "handles" clause does not pick up an event.
         If Not IsNothing(iDefinition) Then
-            Dim firstTermToken As LogicalToken
+            Dim firstTermToken As Token
             firstTermToken = CType(h.Terms(0), Term).Token
             Dim lineWithHandlesClause As LogicalLine
             lineWithHandlesClause = firstTermToken.LogicalLine()
             ' A MyBase handler is attached to the first assignment line in InitializeComponent,
             ' searched across all matching parts of the class, and the method returns after that
             ' one. If there is no InitializeComponent, or no assignment in it, nothing is added.
-            If CType(h.Terms(0), Term).o.ToUpper = "MYBASE" Then
+            If CType(h.Terms(0), Term).Term.ToUpper = "MYBASE" Then
                 ' Should have some code here to add a "IntializeComponent()" call to the constructor in some cases
                 ' But we can't do that easily becuase the constructor may not be available to edit at this time.
                 Dim cLine As ClassLine = lineWithHandlesClause.ContainingClassLine()
@@ -2052,7 +2052,7 @@ CompileProject:
             Dim p As String = Left$(Me.FileName, Me.FileName.Length - 7) & _
                                   ModJSharp.TargetLanguageProjectSuffix & "." & _
                                   ModJSharp.TargetLanguageProjectExtension
-            Dim parts() As String = Split(p, "\")
+            Dim parts() As String = Split(p.Replace("/", "\"), "\")
             Return parts(UBound(parts))
         End Get
     End Property

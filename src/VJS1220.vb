@@ -291,7 +291,7 @@ Public Class CompilerErrorVJS1203
             If tok.IsIdentifierReferenceToken Then
                 Dim t As Term
                 For Each t In DirectCast(tok, IdentifierToken).Terms.Contents
-                    If t.o.ToUpper = upperVarName Then
+                    If t.Term.ToUpper = upperVarName Then
                         If Not IsNothing(t.Definition) Then
                             If t.Definition.IsVariableNameToken Then
                                 Dim ln As LogicalLine
@@ -370,11 +370,11 @@ Public Class CompilerErrorVJS1203
             Dim lastl As TargetLine
             lastl = DirectCast(f.TargetLines().Last, TargetLine)
 
-            If StripWhitespace(lastl.Text) = IVBConverterObject(f.Type).ToTargetLanguage("") & " returnValue;" Then
+            If StripWhitespace(lastl.Text) = CType(f.Type, IVBConverterObject).ToTargetLanguage("") & " returnValue;" Then
                 Dim oldText As String
                 oldText = lastl.Text.Trim()
-                lastl.Text = IVBConverterObject(f.Type).ToTargetLanguage("") & " returnValue = " & _
-                  DefaultValueForType(IVBConverterObject(f.Type).ToTargetLanguage("")) & ";"
+                lastl.Text = CType(f.Type, IVBConverterObject).ToTargetLanguage("") & " returnValue = " & _
+                  DefaultValueForType(CType(f.Type, IVBConverterObject).ToTargetLanguage("")) & ";"
 
                 Fixed = True
                 InsertConversionNote(ConversionNoteType.Local_variable_assigned_default_value, startLine.File.Id, startLine.Project.Id, startLine.TargetLineNbr, oldText, lastl.Text.Trim, startLine.OriginalLineNumber, startLine.PhysicalLine.Text.Trim)

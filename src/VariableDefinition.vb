@@ -362,8 +362,8 @@ EndInitialValue:
         Dim reference As Term
         For Each reference In Name.References.Contents
             ' References with empty text are left unchanged.
-            If reference.o.Length > 0 Then
-                reference.o = newName
+            If reference.Term.Length > 0 Then
+                reference.Term = newName
             End If
         Next
     End Sub

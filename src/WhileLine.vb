@@ -53,13 +53,13 @@ Public NotInheritable Class WhileLine
         m_DoOppositeCondition = False
         ' While is searched before Until, so a line holding both uses the While branch. The
         ' condition runs from the token after the keyword to the last logical token.
-        Dim whileIndex As Integer = Tokens.IndexOf(GetType(WhileToken), 0)
+        Dim whileIndex As Integer = Tokens.IndexOfFirstTokenType(GetType(WhileToken), 0)
         If whileIndex <> NO_INDEX Then
             Dim lastValueTokenOfCondition As Token = LastLogicalToken()
             If IsNothing(lastValueTokenOfCondition) Then Return False
             WhileCondition = New LogicalTokenCollection(CType(Tokens, TokenCollection), whileIndex + 1, lastValueTokenOfCondition.LogicalLineIndex)
         Else
-            Dim untilIndex As Integer = Tokens.IndexOf(GetType(UntilToken), 0)
+            Dim untilIndex As Integer = Tokens.IndexOfFirstTokenType(GetType(UntilToken), 0)
             If untilIndex <> NO_INDEX Then
                 Dim lastValueTokenOfCondition As Token = LastLogicalToken()
                 If IsNothing(lastValueTokenOfCondition) Then Return False
