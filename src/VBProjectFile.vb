@@ -1669,9 +1669,9 @@ Public Class VBProjectFile
 
 
     Function TargetDirectory() As String
-        ' Ends with a backslash, so callers append names directly, as in TargetDirectory() &
+        ' Ends with a separator, so callers append names directly, as in TargetDirectory() &
         ' "Properties".
-        Return Me.Directory & "\" & ModJSharp.TargetLanguageDirectory & "\"
+        Return Me.Directory & IO.Path.DirectorySeparatorChar & ModJSharp.TargetLanguageDirectory & IO.Path.DirectorySeparatorChar
     End Function
 
     Function TargetDirectoryExists() As Boolean

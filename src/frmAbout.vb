@@ -21,7 +21,7 @@ Public Class frmAbout
     ''' Runs on every activation, so the labels are rebuilt each time the window regains focus. The
     ''' framework check runs first so that IsDotNetFramework20 reflects it.
     ''' </summary>
-    Private Sub frmAbout_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmAbout_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         CheckDotNetFrameworkVersion()
 
         Me.Text = "About " & Program

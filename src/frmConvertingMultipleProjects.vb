@@ -83,7 +83,7 @@ Public Class frmConvertingMultipleProjects
     ''' run only once. It runs on the UI thread, and the DoEvents calls are what keep the form
     ''' painting and the timer ticking.
     ''' </summary>
-    Private Sub frmConvertingMultipleProjects_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmConvertingMultipleProjects_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         If m_FirstActivated Then
             m_FirstActivated = False
 

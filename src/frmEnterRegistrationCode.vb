@@ -127,7 +127,7 @@ Public NotInheritable Class frmEnterRegistrationCode
     ''' Activated fires each time the dialog regains focus, so the flag limits the prefill to the
     ''' first showing and keeps later activations from overwriting edits.
     ''' </summary>
-    Private Sub frmEnterRegistrationCode_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmEnterRegistrationCode_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         Me.btnLicense.Visible = False
         If _firstActivated Then
             _firstActivated = False

@@ -34,7 +34,7 @@ Public NotInheritable Class frmNagScreen
     End Sub
 
 
-    Private Sub frmNagScreen_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmNagScreen_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         ' Activated fires again whenever the form regains focus, such as after the registration
         ' dialog closes, so the text is set only once.
         If _firstTime Then
