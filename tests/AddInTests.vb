@@ -1,3 +1,6 @@
+' The tests share the add-in's Connect.applicationObject and its settings, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The add-in's start, as Visual Studio (here its stand-in in stubs/VSHost) loads and calls it.
 ''' </summary>

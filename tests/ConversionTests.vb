@@ -28,9 +28,13 @@ Public Class ConversionTests
         ApplicationSettings.CommentOutDeadCode = True
         Dim dir As String = CopySample("Sample")
         Dim project As New VBProjectFile(Path.Combine(dir, "Sample.vbproj"))
+        Dim messages As New ArrayList
+        AddHandler project.ConversionEvent, Sub(eventType, o1, o2, msg) If eventType = ModConversionEventTypes.ConversionEventType.CompileEnded Then messages.Add(msg)
         project.FindVBCodeProblems(ModMain.ProblemType.Conversion_Problem)
         Assert.False(project.HasCriticalProblems())
         project.DoConversion()
+        ' One compile through the stand-in J# provider, which finds no errors, ends the fix loop.
+        Assert.Equal(New Object() {"Warnings: 0, Errors: 0"}, messages.ToArray())
 
         Dim counter As String = File.ReadAllText(Path.Combine(JSharpDirectory(dir), "Counter.jsl"))
         Assert.Contains("public class Counter", counter)
