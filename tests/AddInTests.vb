@@ -1,4 +1,5 @@
-' The tests share the add-in's Connect.applicationObject and its settings, so they run one at a time.
+' The tests share the add-in's Connect.applicationObject and its settings, and Mono's drawing
+' library crashes when two threads draw windows at once, so they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
