@@ -238,7 +238,9 @@ Public Class frmConvertingMultipleProjects
 
                 Case ModConversionEventTypes.ConversionEventType.FileParsed
                     UpdateStatus(msg)
-                    lblVBLines.Text = CStr(Project.NbrPhysicalLines)
+                    ' The problem scan's parse is left out, as the total adds each project's
+                    ' lines once it is converted.
+                    If Not m_Checking Then lblVBLines.Text = CStr(Project.NbrPhysicalLines)
                     lblVBLines.Refresh()
 
                 Case ModConversionEventTypes.ConversionEventType.PctDone

@@ -79,6 +79,7 @@ Public Class WindowTests
             Raise(window, "frmConvertingMultipleProjects_Activated")
             Assert.True(ControlNamed(window, "pnlNoCompilerErrors").Visible)
             Assert.False(ControlNamed(window, "pnlCompilerErrors").Visible)
+            Assert.Equal(CStr(CType(projects(0), VBProjectFile).NbrPhysicalLines), ControlNamed(window, "lblVBLines").Text)
             window.Close()
         End Using
         Assert.True(File.Exists(Path.Combine(dir, ModJSharp.TargetLanguageDirectory, "Tools.jsl")))
