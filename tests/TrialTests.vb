@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
