@@ -1002,10 +1002,12 @@ DoneWithSpecialCases:
             Return False
         Else
             ' If the parenthesized expression has a default property, the term refers to that
-            ' property's type, not to the expression's own type.
+            ' property's type, not to the expression's own type. The parentheses of CType and
+            ' DirectCast hold no index, so there the term refers to the target type itself.
             Dim parenDefinition As IIdentifierDefinition = DirectCast(prevToken, RightParenToken).Definition()
+            Dim beforeParen As Token = DirectCast(prevToken, RightParenToken).MatchingLeftParenToken().PrevLogicalToken
             If Not IsNothing(parenDefinition) Then
-                If parenDefinition.IsTypeWithDefaultProperty() Then
+                If parenDefinition.IsTypeWithDefaultProperty() AndAlso Not beforeParen.IsCTypeToken AndAlso Not beforeParen.IsDirectCastToken Then
                     parenDefinition = parenDefinition.DefaultPropertyType()
                     If Not IsNothing(parenDefinition) Then
                         term.Definition = parenDefinition

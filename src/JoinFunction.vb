@@ -15,7 +15,7 @@ Public Class JoinFunction
         Try
 
             AllTokens = tc
-            StartPos = startPos
+            Me.StartPos = startPos
 
             If Not IsStatementNamed("Join") Then
                 Return False

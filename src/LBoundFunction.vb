@@ -15,7 +15,7 @@ Public Class LBoundFunction
         Try
 
             AllTokens = tc
-            StartPos = startPos
+            Me.StartPos = startPos
 
             If Not IsStatementNamed("LBound") Then
                 Return False

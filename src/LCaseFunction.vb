@@ -15,7 +15,7 @@ Public Class LCaseFunction
         Try
 
             AllTokens = tc
-            StartPos = startPos
+            Me.StartPos = startPos
 
             If Not IsStatementNamed("LCase") Then
                 Return False

@@ -5,7 +5,7 @@ Public Class LTrimFunction
 
         Try
             AllTokens = tc
-            StartPos = startPos
+            Me.StartPos = startPos
             If Not IsStatementNamed("LTrim") Then Return False
             ' Only the single-argument form whose first token is string-typed matches. An
             ' exception while parsing means no match.

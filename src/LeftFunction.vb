@@ -14,7 +14,7 @@ Public Class LeftFunction
     Try
 
       AllTokens = tc
-      StartPos = startPos
+      Me.StartPos = startPos
 
       If Not IsStatementNamed("Left") Then
         Return False

@@ -16,7 +16,7 @@ Public Class LenFunction
     Try
 
       AllTokens = tc
-      StartPos = startPos
+      Me.StartPos = startPos
 
       If Not IsStatementNamed("Len") Then
         Return False

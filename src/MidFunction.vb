@@ -5,7 +5,7 @@ Public Class MidFunction
 
         Try
             AllTokens = tc
-            StartPos = startPos
+            Me.StartPos = startPos
             If Not IsStatementNamed("Mid") Then Return False
             ' Only the two- and three-argument forms of Mid with a string-typed first token match.
             ' Any exception while parsing counts as no match.

@@ -70,7 +70,7 @@ Public NotInheritable Class ReDimLine
 
         Dim startIndex As Integer
         Dim lastToken As Token = Nothing
-        Dim nextLogicalToken As LogicalToken
+        Dim nextLogicalToken As Token
 
         ' Preserve can only come right after ReDim, so only the second token is tested for it.
         If Me.TokenCount > 1 Then

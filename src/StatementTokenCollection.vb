@@ -204,12 +204,12 @@ tryToString:
 
     ''' <summary>
     ''' The target text of this expression as a value for a receiver of type toType: unchanged when
-    ''' the types are compatible or unknown, otherwise cast to toType's target type.
+    ''' the types are compatible or unknown, otherwise cast to the target name of toType's type.
     ''' </summary>
     Public Function ConvertToType(ByVal toType As IIdentifierDefinition) As String
         Dim text As String = MyClass.ToTargetLanguage()
         If toType Is Nothing OrElse TypesCompatible(Me.Type(), toType) Then Return text
-        Return "(" & toType.ToTargetLanguage() & ")(" & text & ")"
+        Return "(" & toType.Type.ToTargetLanguage() & ")(" & text & ")"
     End Function
 
     ''' <summary>

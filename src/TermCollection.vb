@@ -189,7 +189,7 @@ Public NotInheritable Class TermCollection
 
         Dim t As Term = CType(Contents(0), Term)
 
-        If t.Term = "" Then
+        If t.Term = "" AndAlso ctc = 1 Then
             Return str
         End If
 

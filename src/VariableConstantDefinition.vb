@@ -48,9 +48,10 @@ Public MustInherit Class VariableConstantInitializerTokenCollection : Inherits S
             Dim s As String
             s = MyBase.ToTargetLanguage()
             ' Splitting on spaces: "new Foo" gives two parts with no trailing ")", so it
-            ' becomes "new Foo()". "new Foo(1)" ends in ")" and is left as is.
+            ' becomes "new Foo()". "new Foo(1)" ends in ")" and the array "new int[5]" in "]", and
+            ' both are left as is.
             tokens = s.Split(New [Char]() {" "c})
-            If tokens.Length = 2 AndAlso tokens(0) = "new" AndAlso Not tokens(1) Like "*)" Then
+            If tokens.Length = 2 AndAlso tokens(0) = "new" AndAlso Not tokens(1) Like "*)" AndAlso Not tokens(1) Like "*]" Then
                 s = "new " & tokens(1) & "()"
             End If
             Return s

@@ -86,6 +86,55 @@ Public Class ConversionTests
         Assert.Contains("s = s.Substring(1, 1);", text)
     End Sub
 
+    ''' <summary>
+    ''' Built-in calls side by side, ReDim, assignments that need a cast, member access after CType
+    ''' and an empty array creation, in Try Code. The conversion runs on a background thread, so a
+    ''' hang fails the test instead of stalling the run.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertsBuiltInCallsReDimCastsAndMemberAccess()
+        ApplicationSettings.ConvertLeftFunction = True
+        ApplicationSettings.ConvertRightFunction = True
+        ApplicationSettings.ConvertLenFunction = True
+        ApplicationSettings.ConvertSplitFunction = True
+        ApplicationSettings.ConvertJoinFunction = True
+        ApplicationSettings.ConvertUBoundFunction = True
+        Dim script As New VBScriptProject(New String() {"Public Class W", _
+            "Private m_List As New System.Collections.ArrayList", _
+            "Public Function A(ByVal s As String, ByVal n As Integer) As String", "Return Left(s, 1) & Right(s, 1)", "End Function", _
+            "Public Function B(ByVal s As String, ByVal n As Integer) As String", "Return Len(s) + Len(s) & """"", "End Function", _
+            "Public Function C(ByVal s As String, ByVal n As Integer) As String", "Dim parts() As String = Split(s, "","")", _
+            "Return Join(parts, "";"") & CStr(UBound(parts))", "End Function", _
+            "Public Sub D(ByVal s As String, ByVal n As Integer)", "Dim result() As String", "ReDim result(n - 1)", "ReDim Preserve result(9)", _
+            "Dim d As Double", "d = 3", "Dim m As Decimal", "m = 0", "s &= Chr(65 + n)", "Dim k() As Integer = New Integer(4) {}", "End Sub", _
+            "Public Function E() As String", "Return CType(m_List, System.Collections.ArrayList).Count.ToString()", "End Function", _
+            "End Class"})
+        Dim console As New StringWriter
+        Dim text As String = Nothing
+        System.Console.SetOut(console)
+        Dim worker As New Threading.Thread(Sub()
+                                               script.DoConversion()
+                                               text = script.ConvertedText()
+                                           End Sub)
+        worker.IsBackground = True
+        worker.Start()
+        Dim finished As Boolean = worker.Join(60000)
+        System.Console.SetOut(New StreamWriter(System.Console.OpenStandardOutput()) With {.AutoFlush = True})
+        Assert.True(finished, "The conversion did not end.")
+
+        Assert.Contains("return s.Substring(0, 1) + s.Substring(s.Length - 1, 1);", text)
+        Assert.Contains("return s.Length + s.Length + """";", text)
+        Assert.Contains("return string.Join("";"", parts) + (parts.Length - 1).ToString();", text)
+        Assert.Contains("result = new String[n-1 + 1];", text)
+        Assert.Contains("result = (String[]) Microsoft.VisualBasic.CompilerServices.Utils.CopyArray((Array) result, new String[10]);", text)
+        Assert.Contains("d = (double)(3);", text)
+        Assert.Contains("m = (System.Decimal)(0);", text)
+        Assert.Contains("s += (String)(Strings.Chr(65 + n));", text)
+        Assert.Contains("int[] k = new int[5];", text)
+        Assert.Contains("return ((System.Collections.ArrayList) m_List).get_Count().ToString();", text)
+        Assert.DoesNotContain("Exception", console.ToString())
+    End Sub
+
     <Fact>
     Public Sub ReadsProjectsOfSolution()
         Dim solution As New SolutionFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "Sample.sln"))
