@@ -223,10 +223,10 @@ Public Module ModJSharp
 #Region "Compiler"
 
     ''' <summary>
-    ''' False: the converted project is compiled through the code provider, not by a Visual
-    ''' Studio build.
+    ''' True: the converted project is added to the open solution and compiled by a Visual Studio
+    ''' build, whose Build pane gives the J# compiler's messages.
     ''' </summary>
-    Public Const TargetUseVSCompiler As Boolean = False
+    Public Const TargetUseVSCompiler As Boolean = True
 
     ''' <summary>
     ''' Warnings of the converted project are kept apart from its errors.
@@ -255,7 +255,7 @@ Public Module ModJSharp
         "}" & vbCrLf
 
     ''' <summary>
-    ''' A new J# code provider, which compiles the converted project.
+    ''' A new J# code provider, which compiles the converted text of a Try Code script.
     ''' </summary>
     Public Function NewTargetCodeProvider() As System.CodeDom.Compiler.CodeDomProvider
         Return New Microsoft.VJSharp.VJSharpCodeProvider()

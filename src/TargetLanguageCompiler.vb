@@ -413,7 +413,9 @@ Found:
     '''</summary>
     Public Sub CompileProject()
         Project.RaiseConversionEvent(ModConversionEventTypes.ConversionEventType.CompileStarted, Me, Nothing, "Compile Started")
-        If ModJSharp.TargetUseVSCompiler Then
+        ' A script has no project file for Visual Studio to build; the code provider compiles
+        ' its converted text.
+        If ModJSharp.TargetUseVSCompiler AndAlso Not Project.IsVBScriptProject Then
             CompileProjectWithVSCompiler()
         Else
             CompileProjectWithFramework()

@@ -27,13 +27,15 @@ Public Class ConversionTests
         ApplicationSettings.ConvertUCaseFunction = True
         ApplicationSettings.CommentOutDeadCode = True
         Dim dir As String = CopySample("Sample")
+        ' The converted project is compiled by the Visual Studio that runs the add-in.
+        Connect.applicationObject = New VSHost.Dte
         Dim project As New VBProjectFile(Path.Combine(dir, "Sample.vbproj"))
         Dim messages As New ArrayList
         AddHandler project.ConversionEvent, Sub(eventType, o1, o2, msg) If eventType = ModConversionEventTypes.ConversionEventType.CompileEnded Then messages.Add(msg)
         project.FindVBCodeProblems(ModMain.ProblemType.Conversion_Problem)
         Assert.False(project.HasCriticalProblems())
         project.DoConversion()
-        ' One compile through the stand-in J# provider, which finds no errors, ends the fix loop.
+        ' One build, whose Build pane holds no J# compiler errors, ends the fix loop.
         Assert.Equal(New Object() {"Warnings: 0, Errors: 0"}, messages.ToArray())
 
         Dim counter As String = File.ReadAllText(Path.Combine(JSharpDirectory(dir), "Counter.jsl"))
@@ -67,6 +69,7 @@ Public Class ConversionTests
         lines.Append("End Module" & vbCrLf)
         File.WriteAllText(Path.Combine(dir, "Tools.vb"), lines.ToString())
 
+        Connect.applicationObject = New VSHost.Dte
         Dim project As New VBProjectFile(Path.Combine(dir, "Sample.vbproj"))
         Dim events As New ArrayList
         AddHandler project.ConversionEvent, Sub(eventType, o1, o2, msg) events.Add(eventType)

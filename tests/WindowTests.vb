@@ -72,6 +72,7 @@ Public Class WindowTests
     <Fact>
     Public Sub ConvertingWindowConvertsProjectsAndShowsResultPanel()
         Dim dir As String = ConversionTests.CopySample("Sample")
+        Connect.applicationObject = New VSHost.Dte
         Dim projects As New ArrayList
         projects.Add(New VBProjectFile(Path.Combine(dir, "Sample.vbproj")))
         Using window As New frmConvertingMultipleProjects(projects)
@@ -116,6 +117,11 @@ Public Class WindowTests
             Assert.False(pick.Visible)
         End Using
         Assert.True(File.Exists(Path.Combine(root, "Sample", ModJSharp.TargetLanguageDirectory, "Tools.jsl")))
+        Dim projects As New ArrayList
+        For Each project As EnvDTE.Project In Connect.applicationObject.Solution.Projects
+            projects.Add(project.UniqueName)
+        Next
+        Assert.Equal(New Object() {"Sample\Sample.vbproj", "Sample\JS\SampleJS.vjsproj"}, projects.ToArray())
     End Sub
 
     <Fact>
@@ -202,6 +208,21 @@ Public Class WindowTests
             Assert.Equal(New String() {"Not Converted", Path.Combine(root, "Sample.sln"), "1"}, New String() {rows(0).Text, rows(0).SubItems(1).Text, rows(0).SubItems(2).Text})
             Assert.Equal(Path.Combine(root, "Sample", "Copy.sln"), rows(1).SubItems(1).Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConvertAllSavesEachSolutionWithItsJSharpProjectsAndCountsBuildErrors()
+        Dim solution As String = Path.Combine(OpenSampleSolution(), "Sample.sln")
+        Using window As New frmConvertMultipleSolutions
+            window.Show()
+            Dim row As New ListViewItem(New String() {"Not Converted", solution, "1", "", "", "", ""})
+            CType(ControlNamed(window, "lvSolutions"), ListView).Items.Add(row)
+            Assert.Equal(New String() {"Solutions Converted"}, Dismissing(Sub() ClickToolBar(window, "Convert All")))
+            Assert.Equal(New String() {"Converted", "0"}, New String() {row.Text, row.SubItems(6).Text})
+        End Using
+        Dim text As String = File.ReadAllText(solution)
+        Assert.Contains("""Sample"", ""Sample\Sample.vbproj""", text)
+        Assert.Contains("""SampleJS"", ""Sample\JS\SampleJS.vjsproj""", text)
     End Sub
 
     <Fact>

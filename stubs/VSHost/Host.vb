@@ -7,8 +7,8 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' VSHost some.sln: opens the solution, connects vbtojs2003.Connect (OnConnection with
 ''' ext_cm_AfterStartup, then OnStartupComplete), takes the command the add-in put first on the
-''' Tools menu, asks its status and runs it when it is enabled. Returns 1 when there is nothing to
-''' run.
+''' Tools menu, asks its status and runs it when it is enabled, then saves the open solution.
+''' Returns 1 when there is nothing to run.
 ''' </summary>
 Module Host
 
@@ -57,6 +57,9 @@ Module Host
         Dim varOut As Object = Nothing
         Dim handled As Boolean
         connect.Exec(commandName, EnvDTE.vsCommandExecOption.vsCommandExecOptionDoDefault, varIn, varOut, handled)
+        ' As when the user closes Visual Studio and keeps the changes: the converted projects the
+        ' command added stay in the .sln.
+        ide.Solution.Close(True)
         Return 0
     End Function
 
