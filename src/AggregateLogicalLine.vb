@@ -69,14 +69,13 @@ Public MustInherit Class AggregateLogicalLine
     End Property
 
     ''' <summary>
-    ''' Children's tokens are read through an IdentifierToken loop variable, so this only suits
-    ''' requested types whose tokens are IdentifierTokens.
+    ''' Children's tokens of the requested type are appended after this line's own tokens.
     ''' </summary>
     Public NotOverridable Overrides ReadOnly Property AllTokensOfType(ByVal type As System.Type) As TokenCollection
         Get
             Dim tc As TokenCollection = MyBase.AllTokensOfType(type)
             Dim line As LogicalLine
-            Dim it As IdentifierToken
+            Dim it As Token
             For Each line In LogicalLines.Contents
                 For Each it In line.AllTokensOfType(type).Contents
                     tc.Add(it)
