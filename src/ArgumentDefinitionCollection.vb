@@ -97,9 +97,15 @@ Public NotInheritable Class ArgumentDefinitionCollection
         Dim ad As ArgumentDefinition
         For Each ad In Me.Contents
             If Not ad.Type Is Nothing Then
-                ' Any parameter whose target type name starts with "U" in either case makes the
-                ' list count as not CLS compliant.
-                If Left(CType(ad.Type, IVBConverterObject).ToTargetLanguage().ToUpper, 1) = "U" Then Return False
+                ' Any parameter whose target type is an unsigned integer type, in either case,
+                ' makes the list count as not CLS compliant.
+                Dim typeName As String = CType(ad.Type, IVBConverterObject).ToTargetLanguage().ToUpper.Trim()
+                typeName = typeName.TrimEnd("["c, "]"c, "("c, ")"c, ","c, " "c, "?"c)
+                If typeName.StartsWith("SYSTEM.") Then typeName = typeName.Substring(7)
+                Select Case typeName
+                    Case "UINT", "USHORT", "ULONG", "UINTEGER", "UINT16", "UINT32", "UINT64"
+                        Return False
+                End Select
             End If
         Next
         Return True
