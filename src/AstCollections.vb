@@ -46,15 +46,15 @@ Public Class CallingArgumentTokenCollection : Inherits StatementTokenCollection
 
 
     ''' <summary>
-    ''' A single integer literal is incremented in place, e.g. 5 becomes 6. Any other expression
+    ''' A single integer literal is replaced by the next integer, e.g. 5 becomes 6. Any other expression
     ''' gets "+ 1" appended, e.g. n becomes n + 1.
     ''' </summary>
     Public Sub AddOne()
         If Me.ContentsCount = 1 AndAlso Me.Token(0).IsIntegerToken Then
-            Dim integerToken As IntegerToken = CType(Me.Token(0), IntegerToken)
-            ' CInt throws an OverflowException when the incremented value leaves the Integer
-            ' range.
-            integerToken.Value = CStr(CInt(integerToken.Value) + 1)
+            ' The line's token is replaced, not changed, so converting the line again does not
+            ' add one more. CInt throws an OverflowException when the incremented value leaves
+            ' the Integer range.
+            Me.Contents(0) = New IntegerToken(CInt(Me.Token(0).Value) + 1)
         Else
             Me.Add(New AdditionToken)
             Me.Add(New IntegerToken(1))
