@@ -17,6 +17,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
         Dim i As Int32
         Dim s, s1 As Token
         Dim accum As String
+        Dim depth As Integer = 0
         For i = 0 To ContentsCount - 1
             ' check for a _ to_ _ patern
             s = Me.Token(i)
@@ -31,21 +32,17 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
 
                 ' Only punctuation is copied. Names and numbers fall through with no case, so the
                 ' bounds themselves never appear in this output.
+                ' Only the outer parentheses and their commas give the rank. Those of a call or
+                ' index inside a bound are left out.
                 Select Case accum
                     Case ", "
-                        sb.Append(accum)
-                    Case "("   'This case should not occur
-                        ' Though it is not illegal to define an
-                        ' array without variables, I think that the
-                        ' original code writer could not have intended such
-                        ' a statement
-                        sb.Append("[")
-                    Case ")"
-                        sb.Append("]")
-                    Case "["
-                        sb.Append(accum)
-                    Case "]"
-                        sb.Append(accum)
+                        If depth = 1 Then sb.Append(accum)
+                    Case "(", "["
+                        depth += 1
+                        If depth = 1 Then sb.Append("[")
+                    Case ")", "]"
+                        depth -= 1
+                        If depth = 0 Then sb.Append("]")
                     Case " "
                         sb.Append(" ")
                 End Select
@@ -116,7 +113,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                 tokenValue = vToken.ToTargetLanguage
                 Select Case tokenValue
                     Case ", "
-                        ' Only "[" and "]" change booParenCount. A comma inside brackets stays
+                        ' Brackets and parentheses change booParenCount. A comma inside them stays
                         ' part of the current dimension instead of ending it.
                         If booParenCount = 0 Then
                             Result += AddOneToDef(accum)
@@ -126,10 +123,12 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                         Else
                             accum += tokenValue
                         End If
-                    Case "("   ' continue only if we have something following
-                        accum += "["
+                    Case "("   ' a call's parenthesis; an array index already comes as "["
+                        booParenCount += 1
+                        accum += tokenValue
                     Case ")"
-                        accum += "]"
+                        booParenCount -= 1
+                        accum += tokenValue
                     Case "["
                         booParenCount += 1
                         accum += tokenValue
@@ -163,7 +162,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
             Return ""
         ElseIf Right(def, 1) = "[" Then
             Return def
-        ElseIf IsNumeric(def) Then
+        ElseIf IsNumeric(def) AndAlso Left(def, 1) <> "(" Then
             Return (CInt(def) + 1).ToString
         Else : Return def + " + 1"
         End If
