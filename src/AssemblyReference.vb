@@ -433,7 +433,9 @@ Public NotInheritable Class AssemblyReference
                     Do
                         OutputFileName = SearchSubDirectoriesForFile(PathToFile, FileName)
                         If OutputFileName <> "" Then Exit Do
-                        Dim parent As String = Directory.GetParent(PathToFile).FullName
+                        Dim parentInfo As DirectoryInfo = Directory.GetParent(PathToFile)
+                        If parentInfo Is Nothing Then Return ""
+                        Dim parent As String = parentInfo.FullName
                         If parent = PathToFile Then Return ""
                         PathToFile = parent
                     Loop
@@ -537,8 +539,9 @@ Public NotInheritable Class AssemblyReference
             If Project.IsVS2005() Then
                 ' Nothing compares equal to "" in Visual Basic, so unset properties are left out.
                 If AssemblyName <> "" Then
-                    s.Append(" Include=""" & AssemblyName & """/>")
+                    s.Append(" Include=""" & AssemblyName & """")
                 End If
+                s.Append("/>")
             Else
                 If Name <> "" Then
                     s.Append(vbCrLf & _
