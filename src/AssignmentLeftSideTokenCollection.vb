@@ -23,7 +23,7 @@ Public NotInheritable Class AssignmentLeftSideTokenCollection
             arguments.Add(New TokenCollection(Me, 2, 2))
             Dim leftSideParamsCount As Integer = 0
             Dim currentToken As Token = FifthLogicalToken
-            Dim parenCount As Integer = 0
+            Dim parenCount As Integer = If(currentToken.IsLeftParenToken(), 1, 0)
             Dim isReferenceAssignment As Boolean = False
             ' Counts the start tokens until a comma at depth 0, or until a ")" drops depth to -1,
             ' which means there is no length argument. Mid(s, 3, 2) gives a count of 1, so start
@@ -51,7 +51,7 @@ Public NotInheritable Class AssignmentLeftSideTokenCollection
             'now find the end
             leftSideParamsCount = startPos
             currentToken = Me.Contents(startPos)
-            parenCount = 0
+            parenCount = If(currentToken.IsLeftParenToken(), 1, 0)
             Do While parenCount <> -1 OrElse Not currentToken.IsRightParenToken
                 leftSideParamsCount += 1
                 currentToken = currentToken.NextLogicalToken
