@@ -178,12 +178,12 @@ Public NotInheritable Class CaseExpression : Inherits TokenCollection
 
         ' The colon is appended before the loop, so the stripping only affects the start of
         ' the text. The check is case-insensitive and repeats until neither prefix remains.
-        s = MyBase.ToTargetLanguage("") & ":"
+        s = MyBase.ToTargetLanguage("").TrimStart() & ":"
         Do
             If Left(s, 3).ToUpper() = "IS " Then
                 s = Right(s, s.Length - 3)
             ElseIf Left(s, 2).ToUpper() = "= " Then
-                s = Right(s, s.Length - 3)
+                s = Right(s, s.Length - 2)
             Else
                 Exit Do
             End If
