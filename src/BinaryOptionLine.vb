@@ -12,11 +12,11 @@ Public MustInherit Class BinaryOptionLine
 
     Protected Sub New(ByVal ul As UndefinedLine)
         MyBase.New(ul)
-        ' Only an explicit On token turns the option on. Off, or no keyword at all, leaves it off.
-        If Tokens.AnyTokenIs(GetType(OnToken)) Then
-            IsOn = True
-        Else
+        ' Only an explicit Off token turns the option off. On, or no keyword at all, turns it on.
+        If Tokens.AnyTokenIs(GetType(OffToken)) Then
             IsOn = False
+        Else
+            IsOn = True
         End If
     End Sub
 
