@@ -74,7 +74,7 @@ Public NotInheritable Class CaseSplitter : Inherits LineSplitter
         Dim trimmed As String = Trim(s)
         If Left(trimmed, 1) = "'" Then
             Return True
-        ElseIf trimmed.Length > 2 AndAlso Left(trimmed, 3).ToUpper() = "REM" Then
+        ElseIf trimmed.Length > 2 AndAlso Left(trimmed, 3).ToUpper() = "REM" AndAlso (trimmed.Length = 3 OrElse Char.IsWhiteSpace(trimmed.Chars(3))) Then
             Return True
         Else
             Return False
