@@ -85,7 +85,7 @@ Public NotInheritable Class ChrFunction
                Case 10
                    value = "\n"
                Case 11
-                   value = "\t"
+                   value = "\u000B"
                Case 12
                    value = "\f"
                Case 13
