@@ -453,7 +453,11 @@ Public Class ClassLine
 	Private Function ApplicationEventToTargetLanguage() As String
 		Dim sb As New StringBuilder
 
-		sb.Append("public partial class MyApplication : Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase")
+		If TargetLanguage = ModMain.TargetLanguageType.CSharp Then
+			sb.Append("public partial class MyApplication : Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase")
+		Else
+			sb.Append("public class MyApplication extends Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase")
+		End If
 		sb.Append(_CRLF)
 		sb.Append("{")
 		sb.Append(_CRLF)
@@ -469,16 +473,28 @@ Public Class ClassLine
 		sb.Append(_CRLF)
 		sb.Append("{")
 		sb.Append(_CRLF)
-		sb.Append("(new MyApplication()).Run(new string[] {});")
+		If TargetLanguage = ModMain.TargetLanguageType.CSharp Then
+			sb.Append("(new MyApplication()).Run(new string[] {});")
+		Else
+			sb.Append("(new MyApplication()).Run(new String[] {});")
+		End If
 		sb.Append(_CRLF)
 		sb.Append("}")
 		sb.Append(_CRLF)
 		sb.Append(_CRLF)
 
-		sb.Append("[global::System.Diagnostics.DebuggerStepThrough()]public MyApplication() : base(Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)")
+		If TargetLanguage = ModMain.TargetLanguageType.CSharp Then
+			sb.Append("[global::System.Diagnostics.DebuggerStepThrough()]public MyApplication() : base(Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)")
+		Else
+			sb.Append("/** @attribute System.Diagnostics.DebuggerStepThrough() */public MyApplication()")
+		End If
 		sb.Append(_CRLF)
 		sb.Append("{")
 		sb.Append(_CRLF)
+		If TargetLanguage <> ModMain.TargetLanguageType.CSharp Then
+			sb.Append("super(Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows);")
+			sb.Append(_CRLF)
+		End If
 
 		Dim appEvent As VBFile
 		appEvent = DirectCast(Me.Project.VbFiles.Item("MY PROJECT\APPLICATIONEVENTS.VB"), VBFile)
@@ -487,27 +503,27 @@ Public Class ClassLine
 			For Each c In appEvent.ClassLines.Contents
 				If c.Name.Value = "MyApplication" Then
 					If c.ChildRoutineExists("MyApplication_NetworkAvailabilityChanged") Then
-						sb.Append("base.NetworkAvailabilityChanged += new Microsoft.VisualBasic.Devices.NetworkAvailableEventHandler(this.MyApplication_NetworkAvailabilityChanged);")
+						sb.Append(ApplicationEventWiring("NetworkAvailabilityChanged", "Microsoft.VisualBasic.Devices.NetworkAvailableEventHandler"))
 						sb.Append(_CRLF)
 					End If
 
 					If c.ChildRoutineExists("MyApplication_Shutdown") Then
-						sb.Append("base.Shutdown += new Microsoft.VisualBasic.ApplicationServices.ShutdownEventHandler(this.MyApplication_Shutdown);")
+						sb.Append(ApplicationEventWiring("Shutdown", "Microsoft.VisualBasic.ApplicationServices.ShutdownEventHandler"))
 						sb.Append(_CRLF)
 					End If
 
 					If c.ChildRoutineExists("MyApplication_Startup") Then
-						sb.Append("base.Startup += new Microsoft.VisualBasic.ApplicationServices.StartupEventHandler(this.MyApplication_Startup);")
+						sb.Append(ApplicationEventWiring("Startup", "Microsoft.VisualBasic.ApplicationServices.StartupEventHandler"))
 						sb.Append(_CRLF)
 					End If
 
 					If c.ChildRoutineExists("MyApplication_StartupNextInstance") Then
-						sb.Append("base.StartupNextInstance += new Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventHandler(this.MyApplication_StartupNextInstance);")
+						sb.Append(ApplicationEventWiring("StartupNextInstance", "Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventHandler"))
 						sb.Append(_CRLF)
 					End If
 
 					If c.ChildRoutineExists("MyApplication_UnhandledException") Then
-						sb.Append("base.UnhandledException += new Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventHandler(this.MyApplication_UnhandledException);")
+						sb.Append(ApplicationEventWiring("UnhandledException", "Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventHandler"))
 						sb.Append(_CRLF)
 					End If
 
@@ -549,6 +565,13 @@ Public Class ClassLine
 	''' </summary>
 	Public Function SystemType() As System.Type Implements IIdentifierDefinition.SystemType
 		Return GetType(Object)
+	End Function
+
+	Private Function ApplicationEventWiring(ByVal eventName As String, ByVal handlerType As String) As String
+		If TargetLanguage = ModMain.TargetLanguageType.CSharp Then
+			Return "base." & eventName & " += new " & handlerType & "(this.MyApplication_" & eventName & ");"
+		End If
+		Return "add_" & eventName & "(new " & handlerType & "(this.MyApplication_" & eventName & "));"
 	End Function
 
 	Public ReadOnly Property Self() As VBConverterObject Implements IClassDefinition.Self
@@ -624,6 +647,13 @@ Public Class ClassLine
 				sn.Add(DirectCast(l, ConstructorLine).Name)
 			End If
 		Next
+		If sn.ContentsCount = 0 Then
+			For Each l In Me.AllLogicalLines.Contents
+				If l.IsConstructorLine Then
+					sn.Add(DirectCast(l, ConstructorLine).Name)
+				End If
+			Next
+		End If
 		Constructors = sn
 	End Function
 
