@@ -322,8 +322,7 @@ Public NotInheritable Class CompilerResults
     End Function
 
     ''' <summary>
-    ''' Keeps only the digits, so "VJS1234" gives 1234; a code with no digits leaves an empty
-    ''' string, which CInt cannot convert.
+    ''' Keeps only the digits, so "VJS1234" gives 1234; a code with no digits gives 0.
     ''' </summary>
     Private Function ExtractNumber(ByVal s As String) As Integer
         Dim result As String = ""
@@ -331,6 +330,7 @@ Public NotInheritable Class CompilerResults
         For i = 1 To s.Length
             If IsNumeric(Mid(s, i, 1)) Then result = result & Mid(s, i, 1)
         Next
+        If result.Length = 0 Then Return 0
         Return CInt(result)
     End Function
 
@@ -654,6 +654,9 @@ Public Class CompilerErrorVJS1380
         Do Until l Is Nothing OrElse l.Text.Trim.ToUpper() = "BREAK;"
             l = l.PreviousTargetLine
         Loop
+        If l Is Nothing Then
+            Return MyBase.FixLine
+        End If
         l.Text = "//" & l.Text
 
         Me.Fixed = True
@@ -724,7 +727,7 @@ Public Class CompilerErrorVJS1365
             ' the default field is the only member of the object -- assume that
             ' the default member is a property
 
-            Dim s2 As String = Mid(origLine, n + FieldName.Length - 1).Trim
+            Dim s2 As String = Mid(origLine, n + FieldName.Length).Trim
 
             If s2 Like "=*;" AndAlso Not s2 Like "==*;" Then
 
@@ -849,9 +852,12 @@ Public Class CompilerErrorVJS1343
         ' Only ArrayList is rewritten; the type name is compared without regard to case.
         Select Case TypeName.ToUpper()
             Case "SYSTEM.COLLECTIONS.ARRAYLIST"
-                s = col1 & Me.InsertDefaultAccessor("get_Item")
-                Fixed = True
-                Return s
+                s = Me.InsertDefaultAccessor("get_Item")
+                If s <> line Then
+                    s = col1 & s
+                    Fixed = True
+                    Return s
+                End If
         End Select
         Fixed = False
         Return MyBase.FixLine
