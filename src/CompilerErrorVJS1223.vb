@@ -154,6 +154,7 @@ Public Class CompilerErrorVJS1223
             End If
             Return False
         Catch ex As Exception
+            ConvertTypesDuringConversion = False
             HandleException(ex)
             Return False
         End Try
@@ -252,7 +253,7 @@ DoBaseFix:
                         If restOf.Length > target.Length + 2 Then
                             restOf = target & Mid(restOf, target.Length + 3)
                         Else
-                            restOf = target & Mid(restOf, target.Length)
+                            restOf = target
                         End If
                     End If
                     newLine &= "Microsoft.VisualBasic." & restOf
@@ -278,11 +279,11 @@ DoBaseFix:
                 Select Case typeName
                     Case "System.Decimal"
                         ' set_Amount(x); becomes set_Amount(System.Convert.ToDecimal(x));.
-                        newLine = Left(lineAfter, InStr(lineAfter, "(")) & "System.Convert.ToDecimal(" & Argument(lineAfter, 1) & "));"
+                        newLine = LineBeforeColumn() & Left(lineAfter, InStr(lineAfter, "(")) & "System.Convert.ToDecimal(" & Argument(lineAfter, 1) & "));"
                         Fixed = True
                         Return True
                     Case "System.Int16"
-                        newLine = Left(lineAfter, InStr(lineAfter, "(")) & CastTo(Argument(lineAfter, 1), "short") & ");"
+                        newLine = LineBeforeColumn() & Left(lineAfter, InStr(lineAfter, "(")) & CastTo(Argument(lineAfter, 1), "short") & ");"
                         Fixed = True
                         Return True
                 End Select
@@ -399,7 +400,12 @@ DoBaseFix:
                 Dim rightParenLoc As Integer = FindMatchingRightParen(LineAfterColumn(), leftParenLoc - 1)
                 If loc <> 0 Then
                     Dim args() As String = Arguments(Mid(LineAfterColumn(), loc))
-                    args(2) = CastTo(args(2), "Microsoft.VisualBasic.CompareMethod")
+                    If args.Length = 4 Then
+                        args(3) = CastTo(args(3), "Microsoft.VisualBasic.CompareMethod")
+                        args(2) &= ", " & args(3)
+                    Else
+                        args(2) = CastTo(args(2), "Microsoft.VisualBasic.CompareMethod")
+                    End If
                     Dim newLine As String = LineBeforeColumn() & Left(LineAfterColumn, leftParenLoc) & args(0) & ", " & args(1) & ", " & _
                     args(2) & Mid(LineAfterColumn(), rightParenLoc + 1)
                     Fixed = True
