@@ -64,7 +64,7 @@ BeforeCheck:
                 'can't find enclosing ()'s to liberalize expression so don't
                 Return MyBase.FixLine()
             End If
-            newLine = newLine & tempVarName & Right(linePastCol, linePastCol.Length - castLength)
+            newLine = LineBeforeCol & tempVarName & Right(linePastCol, linePastCol.Length - castLength)
 
 
             Dim retTargetLine As New TargetLine(Me.Parameter & " " & tempVarName & " = " & cast & ";", Me.TargetLine.LogicalLine)
