@@ -62,7 +62,7 @@ Public Class CompilerErrorVJS1320
         ' Any other operand, up to the boolean expression length, is wrapped in
         ' System.Convert.ToBoolean.
         newLine = LineBeforeColumn()
-        newLine = newLine & "System.Convert.ToBoolean(" & Left(linePastColNot, lenOfBooleanExpression).Trim() & ")"
+        newLine = newLine & Left(linePastCol, 1) & "System.Convert.ToBoolean(" & Left(linePastColNot, lenOfBooleanExpression).Trim() & ")"
         newLine = newLine & Right(linePastColNot, linePastColNot.Length - lenOfBooleanExpression)
         Fixed = True
         Return newLine
