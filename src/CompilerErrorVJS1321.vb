@@ -34,12 +34,13 @@ Public NotInheritable Class CompilerErrorVJS1321
         End If
         opLoc = InStr(linepastcol, op)
         If opLoc = 0 Then
-            ' Falls back to "!=" when the reported operator is not found. rightPartEndsAt still
-            ' uses the reported operator's length.
+            ' Falls back to "!=" when the reported operator is not found. The found operator is
+            ' then used for rightPartEndsAt and the rebuilt line.
             opLoc = InStr(linepastcol, "!=")
             If opLoc = 0 Then
                 Return MyBase.FixLine
             End If
+            op = "!="
         End If
         linePastOpNoRHS = Left(linepastcol, opLoc - 1)
         x = 0
