@@ -82,7 +82,7 @@ Public Class CompilerErrorVJS1323
             Return (lineBeforeOp)
         End If
         If LeftType() = "float" AndAlso Me.RightType() = "System.Decimal" Then
-            lineBeforeOp = lineBeforeOp & " " & newleft.Trim() & " + System.Decimal.ToSingle(" & rhs.Trim & ")" & rhsp
+            lineBeforeOp = lineBeforeOp & " " & newleft.Trim() & " " & op & " System.Decimal.ToSingle(" & rhs.Trim & ")" & rhsp
             Fixed = True
             Return (lineBeforeOp)
         End If
