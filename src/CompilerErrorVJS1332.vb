@@ -155,7 +155,7 @@ Public Class CompilerErrorVJS1332
 					InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
 					FixLine = leftExp
 				ElseIf op = "&" Then 
-					leftExp = leftExp & "System.Convert.ToString(int) " & leftOperand & op & " (int) " & rightExp & trailingExp
+					leftExp = leftExp & "System.Convert.ToString((int) " & leftOperand & op & " (int) " & rightExp & ")" & trailingExp
 					Fixed = True
 					InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
 					FixLine = leftExp
