@@ -55,8 +55,7 @@ Public Class ConstantDefinition
 		End If
 
 		If Not IsNothing(Me.Type) Then
-			TargetLanguage.Append(Replace(CType(Me.Type, IVBConverterObject).ToTargetLanguage, "[", ""))
-			TargetLanguage.Replace("]", "")
+			TargetLanguage.Append(Replace(Replace(CType(Me.Type, IVBConverterObject).ToTargetLanguage, "[", ""), "]", ""))
 		ElseIf Not IsNothing(Value) Then
 			' With no declared type, the type is guessed from the first converted character. A
 			' quote gives string, an apostrophe gives char, and a digit gives long. For
