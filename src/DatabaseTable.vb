@@ -16,9 +16,10 @@ Public MustInherit Class DatabaseTable
    End Sub
 
    ''' <summary>
-   ''' An id of 0 reads nothing, and row stays unset.
+   ''' An id of 0 reads nothing, and row stays empty.
    ''' </summary>
    Public Sub New(ByVal id As Integer)
+      row = New Hashtable
       ReadRow(id)
    End Sub
 
