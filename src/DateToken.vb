@@ -31,10 +31,10 @@ Public NotInheritable Class DateToken
 	End Property
 
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		' The # delimiters become double quotes, so "#x#" is written as DateTime.Parse("x"), which
-		' is evaluated at run time.
-		Dim u As String = Replace(Value, "#", """")
-		Dim s As String = "DateTime.Parse(" & u & ")"
+		' "#x#" is written as DateTime.Parse("x", invariant culture), which is evaluated at run time.
+		' The literal is always month/day, whatever the culture of the machine that runs it.
+		Dim u As String = """" & Replace(Value, "#", "") & """"
+		Dim s As String = "DateTime.Parse(" & u & ", System.Globalization.CultureInfo.get_InvariantCulture())"
 		return s
 	End Function
 
