@@ -427,7 +427,7 @@ Public Class CompilerErrorVJS1227
                         fix = fix & Left(LineAfterColumn, eilbp - 1)
                         argumentOriginal = Mid(LineAfterColumn, eilbp)
                     Else
-                        argumentOriginal = argumentOriginal & LineAfterColumn()
+                        argumentOriginal = LineAfterColumn()
                     End If
                     
                     eilbp = ArgumentPos(argumentOriginal, argumentPosition)
