@@ -128,7 +128,9 @@ Public Class DelegateLine
 		If Not IsNothing(Arguments) Then a = Arguments.ToTargetLanguage
 
 		If Not IsNothing(Type) Then
-			result &= Type.ToTargetLanguage & " "
+			result &= Type.ToTargetLanguage
+			If Not IsNothing(ArrayDefinition) Then result &= ArrayDefinition.ToTargetLanguage
+			result &= " "
 		Else
 			' Without an As clause, Sub becomes void and Function becomes object.
 			If IsSub Then
