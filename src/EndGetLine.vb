@@ -16,7 +16,7 @@ Public NotInheritable Class EndGetLine
 
 		' The cast assumes that the starting line is a PropertyGetLine.
 		Dim pgl As PropertyGetLine = CType(StartingLine, PropertyGetLine)
-		If pgl.GenerateReturnVariable Then
+		If pgl IsNot Nothing AndAlso pgl.GenerateReturnVariable Then
 			Dim lgl As LogicalLine = PreviousSigificantLine
 			' A final return is added only when the body's last significant line does not already
 			' return or exit.
