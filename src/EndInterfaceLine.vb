@@ -13,7 +13,7 @@ Public NotInheritable Class EndInterfaceLine
 
 	Public Overrides ReadOnly Property ClosesLine() As Type
 		Get
-			ClosesLine = GetType(NamespaceLine)
+			ClosesLine = GetType(InterfaceLine)
 		End Get
 	End Property
 End Class
