@@ -10,10 +10,11 @@ Public NotInheritable Class EnumMemberLine
         MyBase.New(ul)
     End Sub
     ''' <summary>
-    ''' Shared across every enum and instance. It holds the last J# value, so implicit members
-    ''' continue the count. "A = 5" then "B" gives B = 6 if the counter was at most 5.
+    ''' Shared across every enum and instance. It holds the last J# value of the current enum, so
+    ''' implicit members continue the count. "A = 5" then "B" gives B = 6. End Enum sets it back
+    ''' to -1.
     ''' </summary>
-    Public Shared Value As Integer
+    Public Shared Value As Integer = -1
     Public Overrides Function IsEnumMemberLine() As Boolean
         Return True
     End Function
@@ -59,11 +60,11 @@ Public NotInheritable Class EnumMemberLine
                 Dim v As String
                 v = Me.Expression.ToTargetLanguage("")
                 s += v & ";"
-                ' Only numeric text moves the counter, and an explicit value only ever raises it.
+                ' Only numeric text moves the counter, and an explicit value sets it.
                 ' Symbolic expressions leave it unchanged.
                 If IsNumeric(v) Then
                     Dim i As Integer = CInt(v)
-                    If i > Value Then Value = i
+                    Value = i
                 End If
             Else
                 Value += 1
