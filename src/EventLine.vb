@@ -235,10 +235,6 @@ Public NotInheritable Class EventLine
                 decl += "}" & vbCrLf
             End If
         Else
-            If TargetLanguage = TargetLanguageType.JSharp Then
-                decl = "/** @delegate */" + vbCrLf
-            End If
-
             If MakeStatic Then
                 decl += "private static "
             Else
