@@ -78,10 +78,11 @@ Public NotInheritable Class ExternalAssembly
                 End If
 
                 ' The reject cache is keyed only by assembly and type name. So it is consulted
-                ' only for lookups with no call arguments and no protected members, which are
+                ' only for lookups with an explicit identifier (bare terms also depend on the
+                ' file's imports), no call arguments and no protected members, which are
                 ' the same conditions under which misses are recorded below.
                 If CacheExternalAssemblyRejects Then
-                    If callingArguments = 0 AndAlso Not includeProtected AndAlso Rejects.ContainsKey(Me.FullName() + "." + aTypeName) Then
+                    If identifier <> "" AndAlso callingArguments = 0 AndAlso Not includeProtected AndAlso Rejects.ContainsKey(Me.FullName() + "." + aTypeName) Then
                         Return False
                     End If
                 End If
@@ -204,7 +205,7 @@ Public NotInheritable Class ExternalAssembly
                 End If
                 ' Uses the same conditions as the cache check above. A key reaching here is
                 ' therefore absent, so Add does not fail on a duplicate.
-                If CacheExternalAssemblyRejects AndAlso callingArguments = 0 AndAlso Not includeProtected Then
+                If CacheExternalAssemblyRejects AndAlso identifier <> "" AndAlso callingArguments = 0 AndAlso Not includeProtected Then
                     Rejects.Add(Me.FullName() + "." + aTypeName, Nothing)
                     Return False
                 Else
