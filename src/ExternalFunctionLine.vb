@@ -97,6 +97,7 @@ Public NotInheritable Class ExternalFunctionLine
         Return True
     End Function
     Protected Overrides Function TargetLanguageReturnType() As String
+        If Me.ReturnType Is Nothing Then Return TargetObjectClass
         TargetLanguageReturnType = Me.ReturnType.ToTargetLanguage("")
     End Function
 
