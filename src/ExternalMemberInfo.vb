@@ -423,8 +423,14 @@ Public NotInheritable Class ExternalMemberInfo
         Dim dt As ExternalType
         Try
             If Me._IsIndexableSet Then Return Me._IsIndexable
-            dt = ExternalType.InstanceFor(Me.m_MemberInfo.GetType())
-            If dt.IsIndexable Then
+            dt = Nothing
+            Select Case Me.m_MemberInfo.MemberType
+                Case MemberTypes.Field
+                    dt = ExternalType.InstanceFor(CType(Me.m_MemberInfo, FieldInfo).FieldType)
+                Case MemberTypes.Method
+                    dt = ExternalType.InstanceFor(CType(Me.m_MemberInfo, MethodInfo).ReturnType)
+            End Select
+            If Not dt Is Nothing AndAlso dt.IsIndexable Then
                 Me._IsIndexable = True
             ElseIf Me.m_MemberInfo.MemberType = MemberTypes.Property Then
                 Dim pi As PropertyInfo = CType(Me.m_MemberInfo, PropertyInfo)
