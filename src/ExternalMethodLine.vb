@@ -147,8 +147,12 @@ Public MustInherit Class ExternalMethodLine : Inherits NonAggregateLogicalLine
 		If Not IsNothing(AliasName) Then
 			c &= ",EntryPoint=" & AliasName.ToTargetLanguage("") & ""
 		End If
-		' ExactSpelling and SetLastError are always emitted as true.
-		c &= ", ExactSpelling=true"
+		' ExactSpelling is emitted as false for the Auto charset and true otherwise. SetLastError is always emitted as true.
+		If Not IsNothing(CharsetModifier) AndAlso String.Equals(CharsetModifier.ToTargetLanguage(""), "Auto", System.StringComparison.OrdinalIgnoreCase) Then
+			c &= ", ExactSpelling=false"
+		Else
+			c &= ", ExactSpelling=true"
+		End If
 		If not IsNothing(CharsetModifier) Then
 			c &= ", CharSet=CharSet." & CharsetModifier.ToTargetLanguage("")
 		Else
