@@ -248,7 +248,7 @@ Public Class ExternalType
             Else
                 bf = BindingFlags.IgnoreCase Or BindingFlags.Instance Or BindingFlags.Public
             End If
-            Dim t As PropertyInfo = m_Type.GetProperty(name, bf, Nothing, GetType(Object), types, Nothing)
+            Dim t As PropertyInfo = m_Type.GetProperty(name, bf, Nothing, Nothing, types, Nothing)
             If t Is Nothing Then Return Nothing
             Return ExternalMemberInfo.InstanceFor(t)
         Catch ex As Exception
