@@ -24,7 +24,7 @@ Public NotInheritable Class FloatingPointToken
     ' Constructs a FloatingPointToken from the given double
     Public Sub New(ByVal d As Double)
         Me.New()
-        Value = CStr(d)
+        Value = d.ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 
     ' Constructs a FloatingPointToken
