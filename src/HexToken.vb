@@ -45,6 +45,9 @@ Public NotInheritable Class HexToken
         s = Replace(s, "l", "")
         s = Replace(s, "s", "")
         s = Replace(s, "%", "")
+        If HasLeadingSign(s) Then
+            Return Left(s, 1) & "0x" & Mid(s, 2)
+        End If
         Return "0x" & s
     End Function
 
