@@ -987,7 +987,7 @@ DoneWithSpecialCases:
         ' Fortunately, we can just look at the prev identifier.
         Dim prevToken As Token = PrevLogicalToken
 
-        If prevToken.IsLiteralToken() Then
+        If Not IsNothing(prevToken) AndAlso prevToken.IsLiteralToken() Then
             Dim stringDefinition As IIdentifierDefinition = DirectCast(prevToken, LiteralToken).Definition()
             If Not IsNothing(stringDefinition) Then
                 term.Definition = stringDefinition
