@@ -13,6 +13,9 @@ Public NotInheritable Class IfThenElseSplitter
     '   <stmt> ...
     ' ]
 
+    ' Number of split levels whose End If was already emitted before an enclosing Else.
+    Private iEarlyEndIfs As Integer
+
     Public Sub New(ByVal sourceFile As VBFile)
         MyBase.New(sourceFile)
     End Sub
@@ -102,8 +105,12 @@ Public NotInheritable Class IfThenElseSplitter
             Else
                 col.Add(sStmt)
             End If
-            ' Exactly one End If is added per split level.
-            col.Add("End If") 'Add the trailing "End If" line
+            ' One End If is added per split level, unless a later Else already closed this level.
+            If iEarlyEndIfs > 0 Then
+                iEarlyEndIfs -= 1
+            Else
+                col.Add("End If") 'Add the trailing "End If" line
+            End If
             Return col
         End If
         'Default -- no splitting needed
@@ -150,6 +157,12 @@ Public NotInheritable Class IfThenElseSplitter
         ' Only the text after the first Else is checked for a nested one-line If.
         If Me.IsSplitLine(sStmt) Then
             col.AddRange(SplitLine(sStmt))
+        ElseIf Me.IsEmbeddedElseLine(sStmt) Then
+            ' A further Else belongs to the enclosing If, so this level is closed before it.
+            iEarlyEndIfs += 1
+            Dim n As Integer = col.Count
+            col.AddRange(SplitElseLine(sStmt))
+            col.Insert(n + 1, "End If")
         Else
             col.Add(sStmt)
         End If
