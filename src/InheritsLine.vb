@@ -48,9 +48,9 @@ Public NotInheritable Class InheritsLine 'InheritsStmt
                         End If
                     End If
                 End If
-                DirectCast(cl.SuperclassToken, SuperclassReferenceToken).LogicalLineTokenCollection.Line = cl
-                Return True
             End If
+            DirectCast(cl.SuperclassToken, SuperclassReferenceToken).LogicalLineTokenCollection.Line = cl
+            Return True
         End If
         ' In an interface, tokens from the second to the last become the inherited interfaces.
         If Parent.IsInterfaceLine Then
