@@ -46,7 +46,7 @@ Public Class LeftFunction
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
 
-        Return CallingArgument(0).ToTargetLanguage & ".Substring(0, " & CallingArgument(1).ToTargetLanguage & ")"
+        Return CallingArgument(0).ToTargetLanguage & ".Substring(0, System.Math.Min(" & CallingArgument(0).ToTargetLanguage & ".Length, " & CallingArgument(1).ToTargetLanguage & "))"
 
     End Function
 
