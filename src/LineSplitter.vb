@@ -69,6 +69,7 @@ Public MustInherit Class LineSplitter
                 ' Split line
                 Dim newSplitLines As ArrayList
                 Dim newSplitLine As String
+                Dim firstPieceIndex As Integer = i + 1
                 newSplitLines = SplitLine(s)
                 If skipLoop Then
                     ' This step is nec. to correct the old line numbers in the OriginalLineNbr hash table
@@ -77,7 +78,7 @@ Public MustInherit Class LineSplitter
                     ooov = New Hashtable
                     ' replace original line numbers higher than current line number
                     ' by current line number + new number of lines
-                    For iooov = i + 1 To Me.VBFile.OriginalLineNbr.Count - 1
+                    For iooov = i + 1 To Me.VBFile.OriginalLineNbr.Count
                         ' Moves later entries up by the lines the split adds: three pieces shift
                         ' key 5 to key 7.
                         ooov.Add(iooov + newSplitLines.Count - 1, Me.VBFile.OriginalLineNbr.Item(iooov))
@@ -101,9 +102,9 @@ Public MustInherit Class LineSplitter
                     If skipLoop Then
                         ' Add new line numbers to hash table
                         If Me.VBFile.OriginalLineNbr.ContainsKey(i) Then
-                            Me.VBFile.OriginalLineNbr.Item(i) = Me.VBFile.OriginalLineNbr.Item(newLinesProcessed)
+                            Me.VBFile.OriginalLineNbr.Item(i) = Me.VBFile.OriginalLineNbr.Item(firstPieceIndex)
                         Else
-                            Me.VBFile.OriginalLineNbr.Add(i, Me.VBFile.OriginalLineNbr.Item(newLinesProcessed))
+                            Me.VBFile.OriginalLineNbr.Add(i, Me.VBFile.OriginalLineNbr.Item(firstPieceIndex))
                         End If
                     Else
                         Me.VBFile.OriginalLineNbr.Add(i, newLinesProcessed)
