@@ -107,13 +107,18 @@ Public MustInherit Class LogicalLine
                 Project.RaiseConversionEvent(ConversionEventType.ParseError, Me, Nothing, "Parse Error on: " & Text)
             End Try
 
-            ' Only the backward link is taken from the UndefinedLine. The previous line's forward
-            ' link is redirected so that forward walks reach this line in place of the undefined
-            ' one.
+            ' Both links are taken from the UndefinedLine. The neighbouring lines' links are
+            ' redirected so that walks in either direction reach this line in place of the
+            ' undefined one.
             PreviousLogicalLine = ul.PreviousLogicalLine
+            NextLogicalLine = ul.NextLogicalLine
 
             If Not IsNothing(PreviousLogicalLine) Then
                 PreviousLogicalLine.NextLogicalLine = Me
+            End If
+
+            If Not IsNothing(NextLogicalLine) Then
+                NextLogicalLine.PreviousLogicalLine = Me
             End If
 
             If ParseError Then
