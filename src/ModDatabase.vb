@@ -191,6 +191,7 @@ Public Module ModDatabase
             ' built. No reader is open on the shared connection while those objects are created.
             r = ModDatabase.ExecStoredProcedure("GetLineFixHistory", _
               "compiler_error_id", compilerErrorId)
+            If r Is Nothing Then Return a
             Dim a2 As New ArrayList
             While r.Read
                 a2.Add(r.GetInt32(0))
@@ -721,27 +722,30 @@ Public Module ModDatabase
     Public Function GetCompilerErrorTypeId(ByVal errorCode As String, ByVal isWarning As Boolean) As Integer
         Dim r As OleDbDataReader
         Try
-            ' The loop ends only when the code is found in the cache. After an insert the cache is
-            ' emptied and reloaded from the database, so the stored code must match
-            ' errorCode.Trim.ToUpper for the next pass to find it.
+            ' The loop ends when the code is found in the cache, or after one insert that did not
+            ' make it appear. After an insert the cache is emptied and reloaded from the database,
+            ' with codes trimmed and upper-cased as they are loaded.
+            Dim inserted As Boolean = False
             While True
                 If m_CompilerErrorTypes.Count = 0 Then
                     r = ExecStoredProcedure("GetCompilerErrorTypes")
-                    Do While r.Read
+                    Do While Not r Is Nothing AndAlso r.Read
                         Dim id As Integer = r.GetValue(0)
                         ' Rows with id 0 are left out of the cache, since 0 is what callers read
                         ' as "no type".
                         If id <> 0 Then
                             Dim code As String = r.GetValue(1)
-                            m_CompilerErrorTypes.Add(code, id)
+                            m_CompilerErrorTypes(code.Trim.ToUpper) = id
                         End If
                     Loop
-                    r.Close()
+                    If Not r Is Nothing Then r.Close()
                 End If
                 If m_CompilerErrorTypes.ContainsKey(errorCode.Trim.ToUpper) Then
                     GetCompilerErrorTypeId = CType(m_CompilerErrorTypes(errorCode.Trim.ToUpper), Integer)
                     Exit Function
                 End If
+                If inserted Then Return 0
+                inserted = True
                 ExecStoredProcedure("InsertCompilerErrorType", _
                   "error_code", errorCode, _
                   "is_warning", isWarning)
