@@ -56,10 +56,12 @@ Public NotInheritable Class OctalToken
 
 #Region "Interface Functions"
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        ' Drops the first two characters. For &O17 that leaves 17, which is returned as 017.
-        Dim strValue As String = Strings.Right(Me.Value, Me.Value.Length - 2)
+        ' Drops any sign and the two prefix characters. For &O17 that leaves 17, which is returned as 017.
+        Dim strSign As String = ""
+        If HasLeadingSign(Me.Value) Then strSign = Strings.Left(Me.Value, 1)
+        Dim strValue As String = Strings.Right(Me.Value, Me.Value.Length - 2 - strSign.Length)
 
-        Return "0" & strValue
+        Return strSign & "0" & strValue
     End Function
 #End Region
 
