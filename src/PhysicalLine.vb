@@ -230,7 +230,7 @@ Public NotInheritable Class PhysicalLine
             ' IsRemark needs REM on its own or followed by a space or tab. The comment text starts
             ' four characters later, skipping "REM ", so "REM hi" gives "hi". The "r" case below
             ' must stay identical to this one.
-            If IsRemark(Right(textNoWhitespace, textNoWhitespace.Length - charCounter)) Then
+            If (stringBuilder.Length = 0 OrElse Right(stringBuilder, 1) = ":") AndAlso IsRemark(Right(textNoWhitespace, textNoWhitespace.Length - charCounter)) Then
               AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
               If lastChar > charCounter + 3 Then
                 AddCommentToken(Right(textNoWhitespace, textNoWhitespace.Length - (charCounter + 4)), charCounter + 1, currentLogicalLine, inAttribute)
@@ -243,7 +243,7 @@ Public NotInheritable Class PhysicalLine
               stringBuilder = stringBuilder + currentChar
             End If
           Case "r"c
-            If IsRemark(Right(textNoWhitespace, textNoWhitespace.Length - charCounter)) Then
+            If (stringBuilder.Length = 0 OrElse Right(stringBuilder, 1) = ":") AndAlso IsRemark(Right(textNoWhitespace, textNoWhitespace.Length - charCounter)) Then
               AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
               If lastChar > charCounter + 3 Then
                 AddCommentToken(Right(textNoWhitespace, textNoWhitespace.Length - (charCounter + 4)), charCounter + 1, currentLogicalLine, inAttribute)
@@ -278,14 +278,20 @@ Public NotInheritable Class PhysicalLine
           ' The "-", "*" and "/" cases follow the same pattern: a single operator token, or held
           ' back when "=" follows so a compound operator forms.
           Case "-"c
-            AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
-            stringBuilder = currentChar
-            startOfStringPos = charCounter
-            If charCounter < lastChar Then
-              If Not textAsCharArray(charCounter + 1) = "="c Then
-                AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
-                stringBuilder = ""
-                startOfStringPos = charCounter + 1
+            If stringBuilder.Length > 1 AndAlso Right(stringBuilder, 1).ToUpper = "E"c AndAlso
+            IsNumeric(Left(stringBuilder, stringBuilder.Length - 1)) AndAlso charCounter < lastChar AndAlso
+            IsNumeric(textAsCharArray(charCounter + 1)) Then
+              stringBuilder = stringBuilder + currentChar
+            Else
+              AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
+              stringBuilder = currentChar
+              startOfStringPos = charCounter
+              If charCounter < lastChar Then
+                If Not textAsCharArray(charCounter + 1) = "="c Then
+                  AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
+                  stringBuilder = ""
+                  startOfStringPos = charCounter + 1
+                End If
               End If
             End If
           Case "*"c
@@ -316,7 +322,7 @@ Public NotInheritable Class PhysicalLine
             ' other "&" becomes a concatenation token.
             If charCounter > 0 AndAlso Not textAsCharArray(charCounter - 1) = " "c AndAlso Not CStr(textAsCharArray(charCounter - 1)) = """"c AndAlso Not CStr(textAsCharArray(charCounter - 1)) = ")"c Then
               stringBuilder = stringBuilder + currentChar
-            ElseIf charCounter > 0 Then
+            Else
               AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
               If charCounter < lastChar AndAlso (textAsCharArray(charCounter + 1) = "O"c OrElse textAsCharArray(charCounter + 1) = "H"c OrElse textAsCharArray(charCounter + 1) = "="c) Then
                 stringBuilder = currentChar
@@ -445,7 +451,7 @@ Public NotInheritable Class PhysicalLine
                 ' A colon glued to the preceding word splits the line only when real code follows.
                 ' If only whitespace, an apostrophe comment or REM remains, the colon stays in the
                 ' word.
-                If charsLeftTrimmed.Length > 0 AndAlso Not charsLeftTrimmed Like "'*" AndAlso Not charsLeftTrimmed Like "REM*" Then
+                If charsLeftTrimmed.Length > 0 AndAlso Not charsLeftTrimmed Like "'*" AndAlso Not IsRemark(charsLeftTrimmed) Then
                   stringBuilder = stringBuilder + currentChar
                   AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
                   Dim finishedLine As LogicalLine = FinishLogicalLine(currentLogicalLine, raiseErrorEvents)
@@ -502,7 +508,7 @@ Public NotInheritable Class PhysicalLine
     If s.Length < 3 Then
       Return False
     ElseIf s.Length = 3 Then
-      If s = "REM" Then
+      If sUpper = "REM" Then
         Return True
       Else
         Return False
