@@ -128,7 +128,7 @@ Public NotInheritable Class ProjectPctDoneComputer
     ''' </summary>
     Private Sub RaisePctDoneEvent()
         If IsNothing(Project) Then Return
-        Project.RaiseConversionEvent(ConversionEventType.PctDone, ComputePctDone, Nothing, CStr(ComputePctDone()) & " % Done")
+        Project.RaiseConversionEvent(ConversionEventType.PctDone, ComputePctDone, Nothing, CStr(ComputePctDone() * 100) & " % Done")
     End Sub
     Public Sub SetCurrentTaskPctDone(ByVal pctDone As Double)
         TaskPctDone(CurrentTaskNbr) = pctDone
@@ -138,7 +138,7 @@ Public NotInheritable Class ProjectPctDoneComputer
     ''' For example, 3 of 4 gives 0.75.
     ''' </summary>
     Public Sub SetCurrentTaskPctDone(ByVal current As Integer, ByVal total As Integer)
-        TaskPctDone(CurrentTaskNbr) = CDbl(current) / total
+        TaskPctDone(CurrentTaskNbr) = If(total = 0, CDbl(1), CDbl(current) / total)
         RaisePctDoneEvent()
     End Sub
 #End Region
