@@ -119,7 +119,11 @@ Public NotInheritable Class PropertyGetLine
             If Me.GenerateReturnVariable Then
                 If Me.GenerateReturnVariable Then
                     If Not containingLine.Type Is Nothing Then
-                        code.Append(vbCrLf + containingLine.Type.ToTargetLanguage() + " returnValue;")
+                        Dim arrayDefinition As String = ""
+                        If Not containingLine.ArrayDefinition Is Nothing Then
+                            arrayDefinition = containingLine.ArrayDefinition.ToTargetLanguage()
+                        End If
+                        code.Append(vbCrLf + containingLine.Type.ToTargetLanguage() + arrayDefinition + " returnValue;")
                     End If
                 End If
             End If
@@ -174,7 +178,11 @@ Public NotInheritable Class PropertyGetLine
             If Me.GenerateReturnVariable Then
                 If Me.GenerateReturnVariable Then
                     If Not containingLine.Type Is Nothing Then
-                        code.Append(vbCrLf + containingLine.Type.ToTargetLanguage() + " returnValue;")
+                        Dim arrayDefinition As String = ""
+                        If Not containingLine.ArrayDefinition Is Nothing Then
+                            arrayDefinition = containingLine.ArrayDefinition.ToTargetLanguage()
+                        End If
+                        code.Append(vbCrLf + containingLine.Type.ToTargetLanguage() + arrayDefinition + " returnValue;")
                     End If
                 End If
             End If
