@@ -26,8 +26,8 @@ Inherits BuiltInStatement
 
 #Region "ToTargetLanguage"
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		' String.TrimEnd() with no arguments removes trailing whitespace from the argument.
-		Dim result As String = Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd()"
+		' String.TrimEnd() given only the space character removes trailing spaces from the argument.
+		Dim result As String = Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
 		Return result
 	End Function 'ToTargetLanguage
 #End Region 'ToTargetLanguage
