@@ -47,11 +47,11 @@ Public Class RightFunction
 
         ca0 = Me.CallingArgument(0)
         ca1 = Me.CallingArgument(1)
-        ' For example, Right(s, 3) becomes s.Substring(s.Length - 3, 3).
+        ' For example, Right(s, 3) becomes s.Substring(s.Length - System.Math.Min(s.Length, 3)).
         s = ca0.ToTargetLanguage & ".Substring(" & _
-            ca0.ToTargetLanguage & ".Length - " & _
-            ca1.ToTargetLanguage & ", " & _
-            ca1.ToTargetLanguage & ")"
+            ca0.ToTargetLanguage & ".Length - System.Math.Min(" & _
+            ca0.ToTargetLanguage & ".Length, " & _
+            ca1.ToTargetLanguage & "))"
         t = s
         Return t
     End Function

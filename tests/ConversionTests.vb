@@ -125,7 +125,7 @@ Public Class ConversionTests
         System.Console.SetOut(New StreamWriter(System.Console.OpenStandardOutput()) With {.AutoFlush = True})
         Assert.True(finished, "The conversion did not end.")
 
-        Assert.Contains("return s.Substring(0, System.Math.Min(s.Length, 1)) + s.Substring(s.Length - 1, 1);", text)
+        Assert.Contains("return s.Substring(0, System.Math.Min(s.Length, 1)) + s.Substring(s.Length - System.Math.Min(s.Length, 1));", text)
         Assert.Contains("return s.Length + s.Length + """";", text)
         Assert.Contains("return string.Join("";"", parts) + (parts.Length - 1).ToString();", text)
         Assert.Contains("result = new String[n-1 + 1];", text)
