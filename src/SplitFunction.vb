@@ -32,18 +32,18 @@ Public Class SplitFunction
         Dim ct As CallingArgumentTokenCollection = CallingArgument(1)
         Dim param1 As String = ""
         ' A one-character literal becomes a char literal, e.g. "," becomes ',' and "\" becomes
-        ' '\\'. vbCrLf becomes '\n'. Anything else passes x.ToCharArray()[0], so only the first
-        ' delimiter character is used.
+        ' '\\'. vbCrLf becomes a call of Strings.Split, as String.Split takes only chars in .NET 1.x.
+        ' Anything else passes x.ToCharArray()[0], so only the first delimiter character is used.
         If ct.ContentsCount = 1 Then
             Dim t As Token = ct.Token(0)
             If t.IsStringToken Then
                 Dim stk As StringToken = DirectCast(t, StringToken)
                 If stk.Value.Length = 1 Then
                     param1 = "'" & stk.Value & "'"
-                    param1 = param1.Replace("\", "\\")
+                    param1 = param1.Replace("\", "\\").Replace("'''", "'\''")
                 End If
             ElseIf t.IsVbCrLfToken Then
-                param1 = "'\n'"
+                Return "Microsoft.VisualBasic.Strings.Split(" & CallingArgument(0).ToTargetLanguage & ", ""\r\n"", -1, Microsoft.VisualBasic.CompareMethod.Binary)"
             End If
         End If
         If param1 = "" Then param1 = ct.ToTargetLanguage & ".ToCharArray()[0]"
