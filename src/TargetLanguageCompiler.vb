@@ -366,10 +366,10 @@ Found:
                             outputList.Add(s)
                         End If
                     Next
+                    Exit For
                 End If
-                Me.CompilerResults = New CompilerResults(outputList, Project)
-                Exit For
             Next
+            Me.CompilerResults = New CompilerResults(outputList, Project)
         Catch exc As Exception
             ModMain.HandleException(exc)
         End Try
