@@ -680,10 +680,11 @@ Public NotInheritable Class TargetLine
            Dim s As String = MakeIfStatementFromCase(prevSwitchTL.SwitchExpression, Me.CaseExpression)
            ' True turns the line into "else if (...)", which chains it to the preceding if.
            If makeElseIf Then s = "else " & s
-           Me.Text = s
            ' The block must be collected before "{" is linked in. Otherwise the scan would start
            ' on that brace at depth 1 and run past the following case lines.
            Dim a As ArrayList = Me.FindCaseBlock
+           If a.Count = 0 Then Return Nothing
+           Me.Text = s
            Dim groupTL As New TargetLine("{", Me.LogicalLine)
            groupTL.NextTargetLine = Me.NextTargetLine
            groupTL.NextTargetLine.PreviousTargetLine = groupTL
@@ -703,12 +704,17 @@ Public NotInheritable Class TargetLine
                End If
            Loop
            ' Only a line that is exactly "break;" (ignoring case and surrounding space) becomes
-           ' the closing "}". A line such as "break; // done" gets no closing brace from this
-           ' method.
+           ' the closing "}". Any other last line, such as "break; // done", stays and a new "}"
+           ' is linked in after the block.
            If myLastTL.Text.Trim.ToUpper = "BREAK;" Then
                myLastTL.Text = "}"
            Else
-               System.Diagnostics.Debugger.Break()
+               Dim closeTL As New TargetLine("}", result.LogicalLine)
+               closeTL.NextTargetLine = result.NextTargetLine
+               If Not IsNothing(closeTL.NextTargetLine) Then closeTL.NextTargetLine.PreviousTargetLine = closeTL
+               closeTL.PreviousTargetLine = result
+               result.NextTargetLine = closeTL
+               result = closeTL
            End If
 
            Return result
@@ -998,7 +1004,7 @@ Public NotInheritable Class TargetLine
                End If
 
                Dim result As String = ""
-               For Each x As String In s.Split(ControlChars.Cr)
+               For Each x As String In Split(s, vbCrLf)
                    If result.Length > 0 Then result &= vbCrLf
                    result &= "// " & x & " // LorneRex Warning: THIS LINE MUST BE UNCOMMENTED AND MANUALLY FIXED."
                Next
