@@ -136,7 +136,7 @@ Public NotInheritable Class Term
             'Set the token's definition here
             If IsNothing(oldval) = False Then
                 If oldval.IsExternalObject() = False Then
-                    oldval.References.Contents.Remove(oldval)
+                    oldval.References.Contents.Remove(Me)
                 End If
             End If
             ' Non-external definitions record this term among their references.
