@@ -37,14 +37,15 @@ Public NotInheritable Class TermCollection
         Dim tslist As ArrayList
         Dim i As Integer
 
-        ' IsGlobal is assigned here only when the identifier is not already cached.
+        ' IsGlobal is assigned in both branches; a cached identifier is global when its prefix was stripped.
         If TermArray.ContainsKey(identifier) Then
             tslist = CType(TermArray(identifier), ArrayList)
+            m_IsGlobal = Split(Trim(Replace(Replace(identifier, "[", ""), "]", "")), ".")(0).ToUpper = "GLOBAL" AndAlso CStr(tslist(0)).ToUpper <> "GLOBAL"
         Else
             Dim temp As String = Trim(Replace(Replace(identifier, "[", ""), "]", ""))
             ts = Split(temp, ".")
 
-            If ts(0).ToUpper = "GLOBAL" AndAlso token.Project.IsVS2005 Then
+            If ts(0).ToUpper = "GLOBAL" AndAlso Not token Is Nothing AndAlso token.Project.IsVS2005 Then
                 m_IsGlobal = True
                 ' Mid is 1-based, so position 8 skips the seven characters of "Global.". For
                 ' example, "Global.System.IO" becomes "System.IO".
@@ -249,7 +250,7 @@ Public NotInheritable Class TermCollection
 
             If Not t2.ReferencesDefaultProperty Then
                 If m <> "" AndAlso Not ss.Contains(m) Then
-                    Dim mn As String = CType(Me.Token, IdentifierToken).ModuleName
+                    Dim mn As String = If(Me.Token.IsIdentifierToken, CType(Me.Token, IdentifierToken).ModuleName, "")
                     If m <> mn Then
 
                         ' A member of the previous term's type is reached through that term, so it
