@@ -579,6 +579,7 @@ Public MustInherit Class Token
         If Me.IsIntegerToken Then Return True
         If Not Me.IsIdentifierReferenceToken Then Return False
         With CType(Me, IdentifierReferenceToken)
+            If IsNothing(.Definition) Then Return False
             If .Definition.IsVariableNameToken Then
                 With CType(.Definition, VariableNameToken)
                     Try
