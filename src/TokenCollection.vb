@@ -362,7 +362,7 @@ Public Class TokenCollection
             Return -1
         End If
 
-        For i As Integer = FirstLogicalToken.LogicalLineIndex To LastLogicalToken.LogicalLineIndex
+        For i As Integer = Max(startIndex, FirstLogicalToken.LogicalLineIndex) To LastLogicalToken.LogicalLineIndex
             token = CType(Contents(i), Token)
 
 
@@ -641,6 +641,7 @@ Public Class TokenCollection
                 s.Append([typeOf].ToTargetLanguage())
                 s.Append(manualStringsAfter(i))
                 i = [typeOf].EndingPos
+                Continue For
             End If
 
             ' A matched built-in statement writes its own text and moves i to its last token.
@@ -817,7 +818,7 @@ Public Class TokenCollection
 
                                 referencedMember = CType(nt, IdentifierReferenceToken).Definition
 
-                                Dim propName As String = referencedMember.DefaultPropertyName
+                                Dim propName As String = If(referencedMember Is Nothing, "", referencedMember.DefaultPropertyName)
 
                                 If propName <> "" Then
                                     s.Append(".get_" & propName & referencedMember.Type.DefaultPropertyName & "(")
