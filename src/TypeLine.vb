@@ -99,6 +99,7 @@ Public MustInherit Class TypeLine
 			Return True
 		Else
 			Me._genericTypeDefinitions = New GenericTypeDefinitionCollection(Me, leftParenPos + 1, rightParenPos - 1)
+			Return True
 		End If
 
 	End Function
