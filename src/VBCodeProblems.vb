@@ -73,7 +73,9 @@ Public NotInheritable Class VBCodeProblems
         m_PageNumber = m_PageNumber + 1
 
         ' Draw heading
-        g.DrawImageUnscaled(CType(New Bitmap(ApplicationStartupPath() & "wrench.ico"), Image), New Point(10, 10))
+        Using headingIcon As New Bitmap(ApplicationStartupPath() & "wrench.ico")
+            g.DrawImageUnscaled(headingIcon, New Point(10, 10))
+        End Using
         g.DrawString("LorneRex VB.Net to C# Converter - Code Problems Report", font12, BlueBrush, headingX, top)
         top = top + lineHeight
 
@@ -87,7 +89,9 @@ Public NotInheritable Class VBCodeProblems
         lineHeight = CSng(font8.GetHeight(g))
 
         ' Draw heading
-        g.DrawImageUnscaled(CType(New Bitmap(ApplicationStartupPath() & "folder01.ico"), Image), New Point(10, CInt(top)))
+        Using projectIcon As New Bitmap(ApplicationStartupPath() & "folder01.ico")
+            g.DrawImageUnscaled(projectIcon, New Point(10, CInt(top)))
+        End Using
         g.DrawString("Project: " & Project.FileName, font8, BlueBrush, headingX, top)
         top = top + lineHeight
 
@@ -115,6 +119,10 @@ Public NotInheritable Class VBCodeProblems
                     m_CurrentIndex = i
                     e.HasMorePages = True
                     DrawFooter(e)
+                    font12.Dispose()
+                    font8.Dispose()
+                    BlueBrush.Dispose()
+                    myPen.Dispose()
                     Exit Sub
                 End If
 
@@ -124,7 +132,9 @@ Public NotInheritable Class VBCodeProblems
                     fileName = vbCodeProblem.FileName()
                     top = top + lineHeight
                     ' Draw filename
-                    g.DrawImageUnscaled(CType(New Bitmap(ApplicationStartupPath() & "disk06.ico"), Image), New Point(10, CInt(top)))
+                    Using fileIcon As New Bitmap(ApplicationStartupPath() & "disk06.ico")
+                        g.DrawImageUnscaled(fileIcon, New Point(10, CInt(top)))
+                    End Using
                     g.DrawString("File: " & vbCodeProblem.FileName(), font8, BlueBrush, headingX, top)
                     top = top + lineHeight
 
@@ -164,6 +174,10 @@ Public NotInheritable Class VBCodeProblems
         e.HasMorePages = False
 
         DrawFooter(e)
+        font12.Dispose()
+        font8.Dispose()
+        BlueBrush.Dispose()
+        myPen.Dispose()
         m_PageNumber = 0
         m_CurrentIndex = 0
 
@@ -196,6 +210,9 @@ Public NotInheritable Class VBCodeProblems
         pageStringY = pageStringY + lineHeight
 
         bottomG.DrawString(pageString, font8, blueBrush, pageStringX, pageStringY)
+        font8.Dispose()
+        blueBrush.Dispose()
+        myPen.Dispose()
 
     End Sub
 
