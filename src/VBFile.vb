@@ -417,7 +417,7 @@ Public Class VBFile
         Get
             Dim result As New TokenCollection
             Dim logicalLine As LogicalLine
-            Dim identifierToken As IdentifierToken
+            Dim identifierToken As Object
             For Each logicalLine In LogicalLines.Contents
                 For Each identifierToken In logicalLine.AllTokensOfType(type).Contents
                     result.Add(identifierToken)
@@ -555,7 +555,11 @@ Public Class VBFile
             End If
             If NeedsCompilerServices AndAlso _
                 Not importsWritten.ContainsKey( _
-                    "Microsoft.VisualBasic.CompilerServices") Then
+                    "Microsoft.VisualBasic.CompilerServices") AndAlso _
+                Not importsWritten.ContainsKey( _
+                    "using Microsoft.VisualBasic.CompilerServices;") AndAlso _
+                Not importsWritten.ContainsKey( _
+                    "import Microsoft.VisualBasic.CompilerServices.*;") Then
                 If TargetLanguage = TargetLanguageType.CSharp Then
                     TargetLines.Add("using Microsoft.VisualBasic.CompilerServices;", Nothing)
                 Else
@@ -565,7 +569,9 @@ Public Class VBFile
                     "Microsoft.VisualBasic.CompilerServices", _
                     "Microsoft.VisualBasic.CompilerServices")
             End If
-            If NeedsThreading AndAlso Not importsWritten.ContainsKey("System.Threading") Then
+            If NeedsThreading AndAlso Not importsWritten.ContainsKey("System.Threading") AndAlso _
+                Not importsWritten.ContainsKey("using System.Threading;") AndAlso _
+                Not importsWritten.ContainsKey("import System.Threading.*;") Then
                 If TargetLanguage = TargetLanguageType.CSharp Then
                     TargetLines.Add("using System.Threading;", Nothing)
                 Else
@@ -863,9 +869,12 @@ Public Class VBFile
             Dim rdr As OleDb.OleDbDataReader
             Dim crossRefData As String
             rdr = ModDatabase.ExecSelect("select linecrossref from linecrossref where vbfilename='" & Replace(FileName, "'", "''") & "'")
-            rdr.Read()
-            crossRefData = rdr.GetString(0)
-            rdr.Close()
+            Try
+                rdr.Read()
+                crossRefData = rdr.GetString(0)
+            Finally
+                rdr.Close()
+            End Try
             LineCrossRef = Split(crossRefData, ",")
         Catch e As Exception
             HandleException(e)
