@@ -1589,6 +1589,7 @@ Public Class VBProjectFile
                 nbrSubsDone = nbrSubsDone + 1
                 PctDoneComputer.SetCurrentTaskPctDone(nbrSubsDone, nbrSubs)
             Next
+            PctDoneComputer.EndTask()
         Catch ex As Exception
             ModMain.HandleException(ex)
         End Try
@@ -1869,7 +1870,7 @@ CompileProject:
                     ' In .aspx, .asax, .ascx and config files, VB.NET is referenced
                     ' This can generate errors when imported by VB - so we need to modify it.
                     Me.StatusMessage("Changing Language References in " & fileName)
-                    If (fileName.ToUpper = "WEB.CONFIG") OrElse _
+                    If (shortName.ToUpper = "WEB.CONFIG") OrElse _
                                      (fileName Like "*.asax") OrElse _
                                      (fileName Like "*.aspx") OrElse _
                                      (fileName Like "*.ascx") Then
@@ -1937,8 +1938,8 @@ CompileProject:
                 Dim targetWebInfoFileName As String = TargetDirectory() & TargetFileName & ".webinfo"
                 Dim sw As New System.IO.StreamWriter(targetWebInfoFileName)
                 For Each webInfoLine In webInfoLines
-                    ' Example: the segment "App.vbproj" becomes "<target dir>/App.csproj". The
-                    ' extension becomes csproj for every target language.
+                    ' Example: the segment "App.vbproj" becomes "<target dir>/App.csproj" for a C#
+                    ' target. The new name follows TargetFileName for every target language.
                     If webInfoLine Like "*.vbproj*" Then
                         Dim webInfoParts() As String
                         webInfoParts = Split(webInfoLine, "/")
@@ -1947,7 +1948,7 @@ CompileProject:
                         For Each webInfoPart In webInfoParts
                             If webInfoPart Like "*.vbproj*" Then
                                 p = p & "/" & ModJSharp.TargetLanguageDirectory & "/" & webInfoPart
-                                p = Replace(p, "vbproj", "csproj")
+                                p = Replace(p, ".vbproj", ModJSharp.TargetLanguageProjectSuffix & "." & ModJSharp.TargetLanguageProjectExtension)
                             Else
                                 If p = "" Then
                                     p = webInfoPart
@@ -2363,7 +2364,7 @@ CompileProject:
                     Return False
                 Case "DEFINEDEBUG"    ' handled specially with TRACE
                     Return False
-                Case "DEFINETRACT"    ' handled specially by treating them as part of TRACE
+                Case "DEFINETRACE"    ' handled specially by treating them as part of TRACE
                     Return False
                 Case "OPTIONCOMPARE"
                     Return False
@@ -2651,10 +2652,10 @@ CompileProject:
     End Function
 
     Overridable Function IsVS2005() As Boolean
-        ' This is a string comparison, not a numeric one. "8.0.50727" is greater than "8" and
-        ' gives True; "7.10.3077" gives False. A product version that was never read compares as
-        ' an empty string and gives False.
-        If m_ProductVersion > "8" Then
+        ' The major version is compared as a number. "8.0.50727" and "10.0.30319" give True;
+        ' "7.10.3077" gives False. A product version that was never read counts as 0 and gives
+        ' False.
+        If Val(m_ProductVersion) >= 8 Then
             Return True
         Else
             Return False
