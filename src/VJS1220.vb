@@ -686,6 +686,10 @@ Public Class CompilerErrorVJS1182
 
         Dim tr As String()
         tr = Split(ident, ".")
+        If UBound(tr) = 0 Then
+            Fixed = False
+            Return MyBase.FixLine
+        End If
         Dim t As String
         t = LineBeforeColumn() & " new " & tr(0) & "()"
         Dim i As Integer
