@@ -275,8 +275,10 @@ Public MustInherit Class VariableConstantDefinition : Inherits VBConverterObject
 
             ' The closing attribute token is added after the loop, so the collection holds the
             ' whole block.
-            Me.m_Attributes.Add(t)
-            t = t.NextLogicalToken
+            If Not IsNothing(t) Then
+                Me.m_Attributes.Add(t)
+                t = t.NextLogicalToken
+            End If
         End If
 
         ' The name is the first token that is not one of the listed parameter modifiers. iName
@@ -512,14 +514,20 @@ Public MustInherit Class VariableConstantDefinition : Inherits VBConverterObject
         Me.Name = New VariableNameToken(pi.Name)
         Me.Type = ExternalType.InstanceFor(pi.ParameterType)
 
-        ' Default value mapping: whole numbers become IntegerToken (3.0 gives 3) and other
-        ' numbers become FloatingPointToken (2.5). DBNull and Missing become Nothing, and
-        ' anything else becomes a string token.
+        ' Default value mapping: whole numbers in Integer range become IntegerToken (3.0 gives 3) and other
+        ' numbers become FloatingPointToken (2.5). Booleans become true or false, DBNull and
+        ' Missing become Nothing, and anything else becomes a string token.
         If Not IsNothing(pi.DefaultValue) Then
             Me.Value = Me.CreateValue()
 
-            If IsNumeric(pi.DefaultValue) Then
-                If CInt(pi.DefaultValue) = CDbl(pi.DefaultValue) Then
+            If TypeOf pi.DefaultValue Is Boolean Then
+                If CBool(pi.DefaultValue) Then
+                    Me.Value.Add(New TrueToken())
+                Else
+                    Me.Value.Add(New FalseToken())
+                End If
+            ElseIf IsNumeric(pi.DefaultValue) AndAlso Not TypeOf pi.DefaultValue Is String Then
+                If CDbl(pi.DefaultValue) = Math.Truncate(CDbl(pi.DefaultValue)) AndAlso CDbl(pi.DefaultValue) >= Integer.MinValue AndAlso CDbl(pi.DefaultValue) <= Integer.MaxValue Then
                     Me.Value.Add(New IntegerToken(CInt(pi.DefaultValue)))
                 Else
                     Me.Value.Add(New FloatingPointToken(CDbl(pi.DefaultValue)))
@@ -775,6 +783,10 @@ Public MustInherit Class VariableConstantDeclarationLine : Inherits NonAggregate
             End If
         Next
 
+        If Me.Modifiers Is Nothing Then
+            Return False
+        End If
+
         ' A field in a structure with no visibility of its own takes the structure's. The
         ' structure is forced to Public first if it has none either.
         If Not Me.Modifiers.IsVisibilitySpecified Then
@@ -792,10 +804,6 @@ Public MustInherit Class VariableConstantDeclarationLine : Inherits NonAggregate
 
         If Me.Modifiers.IsStatic Then
             Me.ContainingRoutineLine.HasStaticVariables = True
-        End If
-
-        If Me.Modifiers Is Nothing Then
-            Return False
         End If
 
         i = i
