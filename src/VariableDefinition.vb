@@ -104,10 +104,10 @@ Public Class VariableDefinition
 
 
         If Not IsNothing(Type) Then
-            ' sb.Replace runs over the whole buffer, so "]" is also removed from attribute text
-            ' appended above.
-            sb.Append(Replace(CType(Type, IVBConverterObject).ToTargetLanguage(), "[", ""))
-            sb.Replace("]", "")
+            ' Brackets are removed from the type text only, so attribute text appended above
+            ' keeps its "]".
+            Dim typeText As String = Replace(CType(Type, IVBConverterObject).ToTargetLanguage(), "[", "")
+            sb.Append(Replace(typeText, "]", ""))
         End If
 
         If Not GenericTypeValues Is Nothing Then
