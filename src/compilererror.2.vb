@@ -454,6 +454,7 @@ Public MustInherit Class CompilerError
                         oldLine = availableLine
                         Exit For
                     Next
+                    Me.Fixed = True
                 Else
                     Return False
                 End If
