@@ -160,7 +160,9 @@ Public Class frmConvertMultipleSolutions
         Dim pctAccurate As Double
         ' Each warning and each compiler error is counted as one inaccurate line. For example,
         ' 1000 J# lines with 10 errors and 40 warnings gives 950 / 1000 = 95%.
-        pctAccurate = (nbrJSharpLines - nbrJSharpErrors - nbrWarnings) / nbrJSharpLines
+        If nbrJSharpLines > 0 Then
+            pctAccurate = (nbrJSharpLines - nbrJSharpErrors - nbrWarnings) / nbrJSharpLines
+        End If
         Dim msg As String = ""
         msg += "Total Solutions: " & nbrSolutions & vbCrLf
         msg += "Solutions Converted: " & nbrConvertedSolutions & vbCrLf
@@ -364,8 +366,8 @@ Public Class frmConvertMultipleSolutions
                                 nbrCompileErrors += 1
                             End If
                         Next
+                        Exit For
                     End If
-                    Exit For
                 Next
                 l.SubItems(6).Text = nbrCompileErrors
                 Me.lvSolutions.Refresh()
@@ -439,15 +441,18 @@ NextSolution:
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
                 FileName = OpenFileDialog1.FileName
                 Dim stream As New FileStream(_fileName, FileMode.Open)
-                Dim formatter As New BinaryFormatter
-                formatter.Binder = New SolutionListBinder
-                ' The list is cleared before reading, so if the file fails to load the window is
-                ' left empty.
-                Me.lvSolutions.Items.Clear()
-                For Each l As ListViewItem In CType(formatter.Deserialize(stream), ArrayList)
-                    Me.lvSolutions.Items.Add(l)
-                Next
-                stream.Close()
+                Try
+                    Dim formatter As New BinaryFormatter
+                    formatter.Binder = New SolutionListBinder
+                    ' The list is cleared before reading, so if the file fails to load the window is
+                    ' left empty.
+                    Me.lvSolutions.Items.Clear()
+                    For Each l As ListViewItem In CType(formatter.Deserialize(stream), ArrayList)
+                        Me.lvSolutions.Items.Add(l)
+                    Next
+                Finally
+                    stream.Close()
+                End Try
             End If
         Catch e As Exception
             HandleException(e)
@@ -658,8 +663,8 @@ NextSolution:
         modVbtocs.MouseBusy()
 
         If pct <> pbStatus.Value Then
-            ' Values above 100 are held at 99, so the bar only shows 100 when the loop finishes.
-            If pct > 100 Then pct = 99
+            ' Values of 100 and above are held at 99, so the bar only shows 100 when the loop finishes.
+            If pct > 99 Then pct = 99
             pbStatus.Value = pct
             UpdateElapsedTime()
             Me.pbStatus.Refresh()
