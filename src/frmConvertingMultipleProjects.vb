@@ -171,7 +171,7 @@ Public Class frmConvertingMultipleProjects
         If percentCompleted <> pbStatus.Value Then
             ' Capped at 99 so a single project never shows the bar as finished; 100% is only set
             ' after the loop ends.
-            If percentCompleted > 100 Then percentCompleted = 99
+            If percentCompleted > 99 Then percentCompleted = 99
             pbStatus.Value = percentCompleted
             UpdateElapsedTime()
             pbStatus.Refresh()
@@ -469,8 +469,8 @@ Public Class frmConvertingMultipleProjects
         Dim elapsedTimeTicks As Long = Now.Subtract(m_StartTime).Ticks
         Dim timeRemainingTicks As Double = pctRemaining * elapsedTimeTicks / pctDone
         Dim timeRemaining As New TimeSpan(CLng(timeRemainingTicks))
-        If timeRemaining.Minutes > 1 Then
-            lblEstimatedTimeLeft.Text = CStr(timeRemaining.Minutes) & " minutes"
+        If timeRemaining.TotalMinutes >= 1 Then
+            lblEstimatedTimeLeft.Text = CStr(Math.Floor(timeRemaining.TotalMinutes)) & " minutes"
         Else
             lblEstimatedTimeLeft.Text = "Less than 1 minute"
         End If
