@@ -68,6 +68,7 @@ Module modVbtocs
 
             ConvertProject(open.FileName)
         Catch ex As System.Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Project")
         End Try
 
     End Sub
