@@ -110,7 +110,7 @@ Public NotInheritable Class CompoundLineSplitter
     End Function
 
     ''' <summary>
-    ''' True for text starting with an apostrophe or with "REM" in any case; shorter than three
+    ''' True for text starting with an apostrophe or with the word REM in any case; shorter than three
     ''' characters without an apostrophe is never a comment.
     ''' </summary>
     Private Function IsCommentLine(ByVal s As String) As Boolean
@@ -118,7 +118,7 @@ Public NotInheritable Class CompoundLineSplitter
         If Left(trimmed, 1) = "'" Then
             Return True
         ElseIf Len(trimmed) > 2 Then
-            If Left(trimmed, 3).ToUpper = "REM" Then
+            If Left(trimmed, 3).ToUpper = "REM" AndAlso (trimmed.Length = 3 OrElse Char.IsWhiteSpace(trimmed.Chars(3))) Then
                 Return True
             End If
         End If
