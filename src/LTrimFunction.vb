@@ -24,7 +24,7 @@ Public Class LTrimFunction
             As String
 
         Dim targetExpression As String
-        targetExpression = CallingArgument(0).ToTargetLanguage & ".TrimStart()"
+        targetExpression = CallingArgument(0).ToTargetLanguage & ".TrimStart("" "".ToCharArray())"
         Return targetExpression
 
     End Function

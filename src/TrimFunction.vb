@@ -20,8 +20,8 @@ Public Class TrimFunction
 
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
 		Dim s As String
-		' Trim(s) becomes "s.Trim()".
-		s = CallingArgument(0).ToTargetLanguage & ".Trim()"
+		' Trim(s) becomes s.Trim(" ".ToCharArray()), which removes spaces only.
+		s = CallingArgument(0).ToTargetLanguage & ".Trim("" "".ToCharArray())"
 		Return s
 	End Function
 
