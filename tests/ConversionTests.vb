@@ -102,6 +102,7 @@ Public Class ConversionTests
         ApplicationSettings.ConvertSplitFunction = True
         ApplicationSettings.ConvertJoinFunction = True
         ApplicationSettings.ConvertUBoundFunction = True
+        ApplicationSettings.ConvertMidFunction = True
         Dim script As New VBScriptProject(New String() {"Public Class W", _
             "Private m_List As New System.Collections.ArrayList", _
             "Public Function A(ByVal s As String, ByVal n As Integer) As String", "Return Left(s, 1) & Right(s, 1)", "End Function", _
@@ -111,6 +112,8 @@ Public Class ConversionTests
             "Public Sub D(ByVal s As String, ByVal n As Integer)", "Dim result() As String", "ReDim result(n - 1)", "ReDim Preserve result(9)", _
             "Dim d As Double", "d = 3", "Dim m As Decimal", "m = 0", "s &= Chr(65 + n)", "Dim k() As Integer = New Integer(4) {}", "End Sub", _
             "Public Function E() As String", "Return CType(m_List, System.Collections.ArrayList).Count.ToString()", "End Function", _
+            "Public Sub F(ByVal s As String, ByVal n As Integer)", "Dim c As Char = Chr(11)", "Dim p() As String = Split(s, ""'"")", _
+            "Dim q() As String = Split(s, vbCrLf)", "Mid(s, (n), 2) = ""xy""", "Dim i As Integer = Shell(""notepad"")", "End Sub", _
             "End Class"})
         Dim console As New StringWriter
         Dim text As String = Nothing
@@ -135,7 +138,47 @@ Public Class ConversionTests
         Assert.Contains("s += (String)(Strings.Chr(65 + n));", text)
         Assert.Contains("int[] k = new int[5];", text)
         Assert.Contains("return ((System.Collections.ArrayList) m_List).get_Count().ToString();", text)
+        Assert.Contains("char c = '\u000B';", text)
+        Assert.Contains("String[] p = s.Split('\'');", text)
+        Assert.Contains("String[] q = Microsoft.VisualBasic.Strings.Split(s, ""\r\n"", -1, Microsoft.VisualBasic.CompareMethod.Binary);", text)
+        Assert.Contains("StringType.MidStmtStr(s, n, 2, ""xy"");", text)
+        Assert.Contains("Interaction.Shell(""notepad"", 2, false, -1);", text)
         Assert.DoesNotContain("Exception", console.ToString())
+    End Sub
+
+    ''' <summary>
+    ''' Declarations, literals and blocks that came out as invalid J# or lost their code.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertsDeclarationsLiteralsAndNestedBlocks()
+        Dim script As New VBScriptProject(New String() {"Public Class G", _
+            "Public Enum E", "A = 5", "B = 2", "C", "End Enum", _
+            "Public Delegate Function Names(ByVal a As Integer) As String()", _
+            "Declare Function GetTickCount Lib ""kernel32"" ()", _
+            "Private m_A() As Integer", _
+            "Public ReadOnly Property Items() As Integer()", "Get", "Items = m_A", "End Get", "End Property", _
+            "Public Class Inner", "Private m_B As Integer = Count", "Public Sub New()", "m_B = 5", "End Sub", _
+            "Public ReadOnly Property Count() As Integer", "Get", "Return 1", "End Get", "End Property", "End Class", _
+            "Public Function F(ByVal x As Integer, ByVal a As Boolean, ByVal b As Boolean) As Double", _
+            "Dim theorem As Integer = 2", "Dim d As Double = 1.5E-3", "Dim t As Date = #1/2/2003#", _
+            "Dim w(Math.Max(2, 3)) As Integer", _
+            "If a Then If b Then x = 1 Else x = 2 Else x = 3", _
+            "Select Case x", "Case = 7", "Return 1", "End Select", _
+            "Return d * theorem", "End Function", "End Class"})
+        script.DoConversion()
+        Dim text As String = script.ConvertedText()
+        Assert.Contains("public static final int C = 3;", text)
+        Assert.Contains("public delegate String[] Names(int a);", text)
+        Assert.Contains("public static native Object GetTickCount();", text)
+        Assert.Contains("int[] returnValue;", text)
+        Assert.Equal(1, Split(text, "public Inner()").Length - 1)
+        Assert.Contains("int theorem = 2;", text)
+        Assert.Contains("double d = 1.5E-3;", text)
+        Assert.Contains("DateTime t = DateTime.Parse(""1/2/2003"", System.Globalization.CultureInfo.get_InvariantCulture());", text)
+        Assert.Contains("int[] w = new int[System.Math.Max(2, 3) + 1];", text)
+        Assert.Contains("x = 3;", text)
+        Assert.DoesNotContain("Else", text)
+        Assert.Contains("case 7:", text)
     End Sub
 
     <Fact>
