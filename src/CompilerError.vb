@@ -308,7 +308,7 @@ Public NotInheritable Class CompilerResults
         For Each ce In Me.CompilerErrors.Contents
             ' The Try only guards the addition; an overflow while computing tmp itself is not
             ' caught here.
-            tmp = shift * (ce.v.Column + 2 * ce.v.Line + 3 * ExtractNumber(ce.v.ErrorNumber))
+            tmp = shift * (ce.CompilerError.Column + 2 * ce.CompilerError.Line + 3 * ExtractNumber(ce.CompilerError.ErrorNumber))
             Try
                 rtn = rtn + tmp * sign
             Catch ex As OverflowException

@@ -8,7 +8,7 @@ Inherits VBConverterObjectCollection
         Dim compilerError As CompilerError
         Dim nbrErrors As Integer = 0
         For Each compilerError In Contents
-            With compilerError.v
+            With compilerError.CompilerError
                 If Not .IsWarning Then
                     nbrErrors += 1
                 End If
@@ -20,7 +20,7 @@ Inherits VBConverterObjectCollection
         Dim compilerError As CompilerError
         Dim nbrWarnings As Integer = 0
         For Each compilerError In Contents
-            With compilerError.v
+            With compilerError.CompilerError
                 If .IsWarning Then
                     nbrWarnings += 1
                 End If
@@ -38,7 +38,7 @@ Inherits VBConverterObjectCollection
             For i = 1 To Me.ContentsCount - 1
                 compilerA = CType(Me.Contents(i), CompilerError)
                 compilerB = CType(Me.Contents(i - 1), CompilerError)
-                If compilerA.v.Line = compilerB.v.Line AndAlso compilerA.ErrorNumberAsInteger < compilerB.ErrorNumberAsInteger Then
+                If compilerA.CompilerError.Line = compilerB.CompilerError.Line AndAlso compilerA.ErrorNumberAsInteger < compilerB.ErrorNumberAsInteger Then
                     Dim compilerTemp As CompilerError = compilerB
                     Me.Contents(i - 1) = Me.Contents(i)
                     Me.Contents(i) = compilerTemp

@@ -58,8 +58,8 @@ Public NotInheritable Class CompilerErrorFix
     ''' set.
     ''' </summary>
     Public Function ExportLine() As String
-        ExportLine = Me.CompilerError.v.ErrorNumber & "," & Me.CompilerError.v.FileName & "," & Me.CompilerError.v.Line & "," & _
-            StripWhitespace(Me.CompilerError.v.ErrorText) & "," & Me.CompilerError.v.Column & "," & _
+        ExportLine = Me.CompilerError.CompilerError.ErrorNumber & "," & Me.CompilerError.CompilerError.FileName & "," & Me.CompilerError.CompilerError.Line & "," & _
+            StripWhitespace(Me.CompilerError.CompilerError.ErrorText) & "," & Me.CompilerError.CompilerError.Column & "," & _
             StripWhitespace(Me.TextBefore) & "," & StripWhitespace(Me.TextAfter) & "," & _
             Me.NbrUsedLines & "," & Me.NbrAvailableLines & "," & _
             Me.CompilerError.FixMethod.ToString

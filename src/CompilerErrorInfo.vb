@@ -62,7 +62,7 @@ Inherits VBConverterObject
     End Sub
     Private Sub PopulateFromCompilerError(ByVal compilerError As CompilerError)
         With compilerError
-            Me.CompilerError = .v
+            Me.CompilerError = .CompilerError
             Me.Fixed = .Fixed
             Me.FixMethod = .FixMethod
             ' A missing target or logical line leaves VBText empty and VBLineNbr 0 rather than

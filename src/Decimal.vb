@@ -159,7 +159,7 @@ Public Class CompilerErrorVJS1239
         
         ' This error gets the same throws-clause fix as VJS1237, so that handler does the work and
         ' its Fixed flag is copied back.
-        Dim vjs1237Error As New CompilerErrorVJS1237(v, project)
+        Dim vjs1237Error As New CompilerErrorVJS1237(CompilerError, project)
         
         Dim fix As String = vjs1237Error.FixLine()
         Fixed = vjs1237Error.Fixed

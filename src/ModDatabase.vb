@@ -797,7 +797,7 @@ Public Module ModDatabase
 
         ' Looking up the error type can add a new CompilerErrorType row before the error itself is
         ' inserted.
-        Dim cetId As Integer = GetCompilerErrorTypeId(ce.V.ErrorNumber, ce.V.IsWarning)
+        Dim cetId As Integer = GetCompilerErrorTypeId(ce.CompilerError.ErrorNumber, ce.CompilerError.IsWarning)
         Dim r As OleDbDataReader
         Dim vbFileId As Integer = 0
         If Not ce.VBFile() Is Nothing Then
@@ -824,12 +824,12 @@ Public Module ModDatabase
                   "file_id", vbFileId, _
                   "compiler_error_type_id", cetId, _
                   "pass_nbr", ce.Project.Compiler.PassNbr, _
-                  "col", ce.V.Column, _
-                  "error_number", ce.V.ErrorNumber, _
-                  "error_text", ce.V.ErrorText, _
-                  "file_name", ce.V.FileName, _
-                  "is_warning", ce.V.IsWarning, _
-                  "line_nbr", ce.V.Line, _
+                  "col", ce.CompilerError.Column, _
+                  "error_number", ce.CompilerError.ErrorNumber, _
+                  "error_text", ce.CompilerError.ErrorText, _
+                  "file_name", ce.CompilerError.FileName, _
+                  "is_warning", ce.CompilerError.IsWarning, _
+                  "line_nbr", ce.CompilerError.Line, _
                   "vb_line_nbr", vbLineNumber, _
                   "vb_line_text", vbLineText, _
                   "line_text", IIf(ce.LineText() Is Nothing, "", Trim(ce.LineText())) _

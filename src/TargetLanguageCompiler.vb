@@ -458,7 +458,7 @@ Found:
 
             'Only handle the error if its line number is different
             'from the line number of the previous error handled.
-            If aCompilerError.v.Line <> currentErrorLineNbr Then
+            If aCompilerError.CompilerError.Line <> currentErrorLineNbr Then
                 'We only fix if no other fix succeeded on that line.
 
                 'Call the fix method for the aCompilerError.  
@@ -472,11 +472,11 @@ Found:
                 ' A line is marked as handled once a fix succeeds or the error reports available
                 ' lines. An immediately following error on the same line is then skipped.
                 If Fixed OrElse aCompilerError.AvailableLineCount > 0 Then
-                    currentErrorLineNbr = aCompilerError.v.Line
+                    currentErrorLineNbr = aCompilerError.CompilerError.Line
                 End If
                 lineCountChanged += aCompilerError.AvailableLineCount
             End If
-            Project.RaiseConversionEvent(ModConversionEventTypes.ConversionEventType.CompilerError, aCompilerError, Nothing, aCompilerError.v.ErrorText)
+            Project.RaiseConversionEvent(ModConversionEventTypes.ConversionEventType.CompilerError, aCompilerError, Nothing, aCompilerError.CompilerError.ErrorText)
         Next aCompilerError
 
         ' The target files are rewritten only when at least one fix succeeded.

@@ -718,9 +718,9 @@ Public Class VBFile
             Dim nbrInError As Integer = 0
             Dim prevErrorNbr As Integer = -1
             For Each err In CompilerErrors.Contents
-                If Not err.v.Line = prevErrorNbr Then
+                If Not err.CompilerError.Line = prevErrorNbr Then
                     nbrInError += 1
-                    prevErrorNbr = err.v.Line
+                    prevErrorNbr = err.CompilerError.Line
                 End If
             Next
             NbrTargetLinesInError = nbrInError

@@ -2419,12 +2419,12 @@ CompileProject:
                 Dim lastErrorLine As Integer = -1
                 Dim ce As CompilerError
                 For Each ce In vbFile.CompilerErrors.Contents
-                    If ce.v.Line <> lastErrorLine Then
-                        If ignoreWarnings And ce.v.IsWarning Then
+                    If ce.CompilerError.Line <> lastErrorLine Then
+                        If ignoreWarnings And ce.CompilerError.IsWarning Then
 
                         Else
                             result = result + 1
-                            lastErrorLine = ce.v.Line
+                            lastErrorLine = ce.CompilerError.Line
                         End If
                     End If
                 Next

@@ -38,9 +38,9 @@ Public MustInherit Class CompilerError
     Protected Sub New(ByVal ce As System.CodeDom.Compiler.CompilerError, ByVal project As VBProjectFile)
         MyClass.New()
 
-        ' v and Project must be set before FindTargetLine, which reads the file name and line from
-        ' v and the file list from Project.
-        v = ce
+        ' CompilerError and Project must be set before FindTargetLine, which reads the file name and line from
+        ' CompilerError and the file list from Project.
+        CompilerError = ce
         Me.Project = project
         Me.TargetLine = FindTargetLine()
         ' The line text is captured once here. LineText keeps returning it even after Fix or Refix
@@ -200,9 +200,9 @@ Public MustInherit Class CompilerError
     '''     The CompilerError object of interest.
     ''' </summary>
     '''----------------------------------------------------------------------------------------
-    Public Property v() As System.CodeDom.Compiler.CompilerError
+    Public Property CompilerError() As System.CodeDom.Compiler.CompilerError
         Get
-            v = m_CompilerError
+            CompilerError = m_CompilerError
         End Get
         Set(ByVal Value As System.CodeDom.Compiler.CompilerError)
             m_CompilerError = Value
@@ -267,7 +267,7 @@ Public MustInherit Class CompilerError
                 Return Nothing
             End If
             ' ReSharper disable AssignmentIsFullyDiscarded
-            targetLineNbr = Me.v.Line
+            targetLineNbr = Me.CompilerError.Line
             If targetLineNbr = 0 Then
                 Return Nothing
             End If
@@ -298,7 +298,7 @@ Public MustInherit Class CompilerError
         End If
 
         With Me
-            f = .v.FileName
+            f = .CompilerError.FileName
             ' An error without a file name cannot be mapped.
             If f = "" Then
                 Return Nothing
@@ -638,7 +638,7 @@ Public MustInherit Class CompilerError
     ''' </summary>
     '''----------------------------------------------------------------------------------------
     Public Function Column() As Integer
-        Column = Me.v.Column
+        Column = Me.CompilerError.Column
     End Function
 
     '''----------------------------------------------------------------------------------------
@@ -647,7 +647,7 @@ Public MustInherit Class CompilerError
     ''' </summary>
     '''----------------------------------------------------------------------------------------
     Public Function ErrorText() As String
-        ErrorText = Me.v.ErrorText
+        ErrorText = Me.CompilerError.ErrorText
     End Function
 
     '''----------------------------------------------------------------------------------------
@@ -764,7 +764,7 @@ Public MustInherit Class CompilerError
 
         ' Every occurrence of CompilerErrorPrefix is removed. A remainder of 0103 gives 103, and
         ' anything non-numeric gives 0.
-        errorNbrStr = v.ErrorNumber
+        errorNbrStr = CompilerError.ErrorNumber
         errorNbrStr = Replace(errorNbrStr, CompilerErrorPrefix, "")
         If (errorNbrStr Is Nothing) _
         OrElse (Not IsNumeric(errorNbrStr)) Then
