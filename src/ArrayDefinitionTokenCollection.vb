@@ -93,7 +93,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
     ''' </summary>
     Public Function InitialValueArrayDefinition() As String
         Dim Result As String
-        Dim booParenCount As Integer
+        Dim parenCount As Integer
         Dim vToken As Token
         Dim i As Integer
         Dim aToken As Token
@@ -102,7 +102,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
         Result = "["
         '  Initial value
         accum = ""
-        booParenCount = 0
+        parenCount = 0
         ' Starts at 1 and stops at Count - 2 to leave out the enclosing parentheses.
         For i = 1 To Me.Contents.Count - 2
             vToken = CType(Me.Contents(i), Token)
@@ -113,9 +113,9 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                 tokenValue = vToken.ToTargetLanguage
                 Select Case tokenValue
                     Case ", "
-                        ' Brackets and parentheses change booParenCount. A comma inside them stays
+                        ' Brackets and parentheses change parenCount. A comma inside them stays
                         ' part of the current dimension instead of ending it.
-                        If booParenCount = 0 Then
+                        If parenCount = 0 Then
                             Result += AddOneToDef(accum)
                             ' in this case we are done with a dimension
                             Result += tokenValue
@@ -124,16 +124,16 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                             accum += tokenValue
                         End If
                     Case "("   ' a call's parenthesis; an array index already comes as "["
-                        booParenCount += 1
+                        parenCount += 1
                         accum += tokenValue
                     Case ")"
-                        booParenCount -= 1
+                        parenCount -= 1
                         accum += tokenValue
                     Case "["
-                        booParenCount += 1
+                        parenCount += 1
                         accum += tokenValue
                     Case "]"
-                        booParenCount -= 1
+                        parenCount -= 1
                         accum += tokenValue
                     Case Else
                         accum += tokenValue

@@ -340,8 +340,8 @@ Public Class ClassLine
 				Next
 			End If
 
-			Dim iscsharp As Boolean
-			iscsharp = True
+			Dim isFirst As Boolean
+			isFirst = True
 
 			' For example, base Foo and interface IBar give " : Foo, IBar" in C# and " extends
 			' Foo implements IBar" in J#.
@@ -349,11 +349,11 @@ Public Class ClassLine
 
 
 				For Each vbConverter As Token In vbConverterSuperAndInterface
-					If iscsharp Then
+					If isFirst Then
 
 						sb.Append(" : ")
 						sb.Append(vbConverter.ToTargetLanguage)
-						iscsharp = False
+						isFirst = False
 					Else
 						sb.Append(", " & vbConverter.ToTargetLanguage)
 					End If
@@ -361,22 +361,22 @@ Public Class ClassLine
 
 			Else
 				For Each vbConverter As Token In vbConverterSuper
-					If iscsharp Then
+					If isFirst Then
 
 						sb.Append(" extends ")
 						sb.Append(vbConverter.ToTargetLanguage)
-						iscsharp = False
+						isFirst = False
 					Else
 						sb.Append(", " & vbConverter.ToTargetLanguage)
 					End If
 				Next
-				iscsharp = True
+				isFirst = True
 				For Each vbConverter As Token In vbConverterInterfaces
-					If iscsharp Then
+					If isFirst Then
 
 						sb.Append(" implements ")
 						sb.Append(vbConverter.ToTargetLanguage)
-						iscsharp = False
+						isFirst = False
 					Else
 						sb.Append(", " & vbConverter.ToTargetLanguage)
 					End If

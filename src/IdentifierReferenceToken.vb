@@ -1193,12 +1193,12 @@ DoneWithSpecialCases:
             End If
 
             Dim result2 As String = MyBase.ToTargetLanguage("")
-            Dim nnseks As String = result2.Split("."c)(0)
-            Dim vnseks As String = Value.Split("."c)(0)
+            Dim targetFirstSegment As String = result2.Split("."c)(0)
+            Dim sourceFirstSegment As String = Value.Split("."c)(0)
             ' The escape character is added only when both the source's first segment and the
             ' output's first segment are target reserved words, and the output does not already
             ' start with "@".
-            If IsTargetLanguageReserveWord(vnseks.ToLower()) AndAlso IsTargetLanguageReserveWord(nnseks.ToLower()) AndAlso Not result2 Like "@*" Then
+            If IsTargetLanguageReserveWord(sourceFirstSegment.ToLower()) AndAlso IsTargetLanguageReserveWord(targetFirstSegment.ToLower()) AndAlso Not result2 Like "@*" Then
                 result2 = TargetSpecialChar & result2
             End If
 
