@@ -327,7 +327,7 @@ EndInitialValue:
 
         Me.Value = New VariableInitializerTokenCollection()
 
-        ' if the variable is an array, set to null per bug 184304
+        ' if the variable is an array, set to null
         If Not Me.ArrayDefinition Is Nothing Then
             Me.Value.LiteralValue = "null"
             Return
