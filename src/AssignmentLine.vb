@@ -304,7 +304,7 @@ Public NotInheritable Class AssignmentLine
                 ' zero-based index of "[".
                 If ss(i) Like "*]" Then
                     Dim leftBracketLocation As Integer = FindMatchingLeftBracket(ss(i), ss(i).Length - 1)
-                    If leftBracketLocation <> -1 Then
+                    If leftBracketLocation <> NO_INDEX Then
                         ss(i) = Left(ss(i), leftBracketLocation) & "().set_Item(" _
                             & Mid(ss(i), leftBracketLocation + 2, ss(i).Length - leftBracketLocation - 2) & ")"
                     End If
