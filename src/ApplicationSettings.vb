@@ -166,7 +166,7 @@ Public Module ApplicationSettings
 
     Public Property PromptIfAlreadyConverted() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.PromptIfAlreadyConverted, True))
+            Return GetBoolSetting(SettingsField.PromptIfAlreadyConverted, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.PromptIfAlreadyConverted, Value)
@@ -267,7 +267,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertChrFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertChrFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertChrFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertChrFunction, Value)
@@ -276,7 +276,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertLenFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertLenFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertLenFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertLenFunction, Value)
@@ -285,7 +285,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertUCaseFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertUCaseFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertUCaseFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertUCaseFunction, Value)
@@ -294,7 +294,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertLCaseFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertLCaseFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertLCaseFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertLCaseFunction, Value)
@@ -303,7 +303,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertLeftFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertLeftFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertLeftFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertLeftFunction, Value)
@@ -312,7 +312,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertRightFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertRightFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertRightFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertRightFunction, Value)
@@ -321,7 +321,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertRTrimFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertRTrimFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertRTrimFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertRTrimFunction, Value)
@@ -330,7 +330,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertLTrimFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertLTrimFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertLTrimFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertLTrimFunction, Value)
@@ -339,7 +339,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertTrimFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertTrimFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertTrimFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertTrimFunction, Value)
@@ -348,7 +348,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertMidFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertMidFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertMidFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertMidFunction, Value)
@@ -357,7 +357,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertReplaceFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertReplaceFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertReplaceFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertReplaceFunction, Value)
@@ -366,7 +366,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertSplitFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertSplitFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertSplitFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertSplitFunction, Value)
@@ -375,7 +375,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertJoinFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertJoinFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertJoinFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertJoinFunction, Value)
@@ -384,7 +384,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertMsgBoxFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertMsgBoxFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertMsgBoxFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertMsgBoxFunction, Value)
@@ -393,7 +393,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertUBoundFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertUBoundFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertUBoundFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertUBoundFunction, Value)
@@ -402,7 +402,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertLBoundFunction() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertLBoundFunction, True))
+            Return GetBoolSetting(SettingsField.ConvertLBoundFunction, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertLBoundFunction, Value)
@@ -460,7 +460,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertToPlusPlus() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertToPlusPlus, True))
+            Return GetBoolSetting(SettingsField.ConvertToPlusPlus, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertToPlusPlus, Value)
@@ -469,7 +469,7 @@ Public Module ApplicationSettings
 
     Public Property ConvertToMinusMinus() As Boolean
         Get
-            Return CBool(GetBoolSetting(SettingsField.ConvertToMinusMinus, True))
+            Return GetBoolSetting(SettingsField.ConvertToMinusMinus, True)
         End Get
         Set(ByVal Value As Boolean)
             SaveBoolSetting(SettingsField.ConvertToMinusMinus, Value)

@@ -92,7 +92,7 @@ Public NotInheritable Class HandlesClauseToken
                         If mnm.ToUpper = nm.ToUpper Then
                             Dim k As Integer
                             For k = 0 To j - 1
-                                parentname = parentname & "." & CType(terms(k), Term)(CBool(IIf(k = 0, True, False)))
+                                parentname = parentname & "." & CType(terms(k), Term)(k = 0)
                             Next k
                             If parentname Like ".*" Then
                                 parentname = Mid(parentname, 2)

@@ -1225,7 +1225,7 @@ DoneWithSpecialCases:
                 Dim leftParen As Token = NextLogicalToken()
                 If Not IsNothing(leftParen) AndAlso leftParen.IsLeftParenToken Then
                     Dim leftParenToken As LeftParenToken = DirectCast(leftParen, LeftParenToken)
-                    DirectCast(leftParenToken, LeftParenToken).ForArray = True
+                    leftParenToken.ForArray = True
                     leftParenToken.MatchingRightParenToken.ForArray = True
                 End If
             End If

@@ -70,7 +70,7 @@ Public MustInherit Class IdentifierToken
         If IsPropertyNameToken() Then
             ' This relies on IsPropertyNameToken being true only for a PropertyNameToken whose
             ' line is a PropertyLine. Otherwise one of these casts throws.
-            If CType(CType(CType(Me, PropertyNameToken).LogicalLine, PropertyLine).Modifiers, ModifierTokenCollection).IsDefault Then
+            If CType(CType(Me, PropertyNameToken).LogicalLine, PropertyLine).Modifiers.IsDefault Then
                 Return True
             Else
                 Return False
@@ -196,7 +196,7 @@ Public MustInherit Class IdentifierToken
   Public ReadOnly Property IsWithMemberToken() As Boolean
       Get
             ' Check that the first term contents is a blank.
-            If CType(CType(Terms.Item(0), Term).Term, String) = "" Then
+            If CType(Terms.Item(0), Term).Term = "" Then
                 ' An empty first term marks a member written with a leading dot inside a With
                 ' block.
                 Return True
@@ -543,7 +543,7 @@ Public MustInherit Class IdentifierToken
                     End If
 
                     ' try each argument in containing procedure
-                    cArguments = CType(lnA, NamedAggregrateLogicalLine).Arguments
+                    cArguments = lnA.Arguments
                     For Each sig In cArguments.Contents
                         If CType(sig.Name, IdentifierToken).Value.ToUpper = s AndAlso _
                                  term.CanAssignDefinition(sig.Name) Then

@@ -49,7 +49,7 @@ Public NotInheritable Class InheritsLine 'InheritsStmt
                     End If
                 End If
             End If
-            DirectCast(cl.SuperclassToken, SuperclassReferenceToken).LogicalLineTokenCollection.Line = cl
+            cl.SuperclassToken.LogicalLineTokenCollection.Line = cl
             Return True
         End If
         ' In an interface, tokens from the second to the last become the inherited interfaces.

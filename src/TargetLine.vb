@@ -114,7 +114,7 @@ Public NotInheritable Class TargetLine
                If IsNothing(m_Fixes) Then
                    m_Fixes = New CompilerErrorFixCollection
                End If
-               Return CType(m_Fixes, CompilerErrorFixCollection)
+               Return m_Fixes
            End Get
            Set(ByVal Value As CompilerErrorFixCollection)
                m_Fixes = Value
@@ -216,7 +216,7 @@ Public NotInheritable Class TargetLine
 
        Public Function Project() As VBProjectFile
            If Not IsNothing(Me.LogicalLine) Then
-               Return CType(Me.LogicalLine.Project, VBProjectFile)
+               Return Me.LogicalLine.Project
            Else
                Return Nothing
            End If
@@ -486,7 +486,7 @@ Public NotInheritable Class TargetLine
                ' colon. For "case 5:", i=1 and j=7, so Mid(text, 5, 2) = " 5", trimmed to "5".
                Dim i As Integer = InStr(Me.Text, "case")
                Dim j As Integer = InStr(Me.Text, ":")
-               Dim e As String = CStr(Mid(Me.Text, i + 4, j - i - 4))
+               Dim e As String = Mid(Me.Text, i + 4, j - i - 4)
 
                Return Trim(e)
            Catch e As Exception

@@ -69,7 +69,7 @@ Public NotInheritable Class TypeConversionStatement
    Public Overrides Function Match(ByVal tc As TokenCollection, ByVal startPos As Integer) As Boolean
       Me.AllTokens = tc
       Me.StartPos = startPos
-      Dim conversionToken As Token = CType(tc.Token(startPos), Token)
+      Dim conversionToken As Token = tc.Token(startPos)
       If (Not conversionToken.IsTypeConversionToken) Then
          Return False
       End If

@@ -57,7 +57,7 @@ Public NotInheritable Class VBCodeProblems
         'in this case, the length and height of the columns
         Dim g As Graphics = e.Graphics
         Dim font8 As Font
-        Dim lineHeight As Single = CSng(font12.GetHeight(g))
+        Dim lineHeight As Single = font12.GetHeight(g)
 
         Dim y As Single
         Dim headingX As Single = 30
@@ -80,13 +80,13 @@ Public NotInheritable Class VBCodeProblems
         top = top + lineHeight
 
         ' draw line underneath heading
-        g.DrawLine(myPen, CSng(0), CSng(top), CSng(e.PageBounds.Width), CSng(top))
+        g.DrawLine(myPen, CSng(0), top, CSng(e.PageBounds.Width), top)
         top = top + lineHeight
 
         'define type and type info
         'this time we are using an 8 font
         font8 = New Font("Arial", 8)
-        lineHeight = CSng(font8.GetHeight(g))
+        lineHeight = font8.GetHeight(g)
 
         ' Draw heading
         Using projectIcon As New Bitmap(ApplicationStartupPath() & "folder01.ico")
@@ -146,23 +146,23 @@ Public NotInheritable Class VBCodeProblems
                 ' don't show these fields if they are not populated
                 If vbCodeProblem.LineNbr() > 0 Then
                     g.DrawString("Line Nbr:", font8, BlueBrush, headingX, top)
-                    g.DrawString(vbCodeProblem.LineNbr().ToString, font8, BlueBrush, CSng(terminalX), top)
+                    g.DrawString(vbCodeProblem.LineNbr().ToString, font8, BlueBrush, terminalX, top)
                     top = top + lineHeight
                 End If
 
                 If vbCodeProblem.LineText() <> "" Then
                     g.DrawString("Line:", font8, BlueBrush, headingX, top)
-                    g.DrawString(vbCodeProblem.LineText(), font8, BlueBrush, CSng(terminalX), top)
+                    g.DrawString(vbCodeProblem.LineText(), font8, BlueBrush, terminalX, top)
                     top = top + lineHeight
                 End If
 
 
                 g.DrawString("Problem:", font8, BlueBrush, headingX, top)
-                g.DrawString(vbCodeProblem.ErrorText(), font8, BlueBrush, CSng(terminalX), top)
+                g.DrawString(vbCodeProblem.ErrorText(), font8, BlueBrush, terminalX, top)
                 top = top + lineHeight
 
                 g.DrawString("Suggested Action:", font8, BlueBrush, headingX, top)
-                g.DrawString(vbCodeProblem.SuggestedAction(), font8, BlueBrush, CSng(terminalX), top)
+                g.DrawString(vbCodeProblem.SuggestedAction(), font8, BlueBrush, terminalX, top)
                 top = top + lineHeight
 
                 ' push down a line

@@ -132,7 +132,7 @@ Public NotInheritable Class WithTokenCollection
         vbf.ImportDefinitions = FirstLogicalToken.File.ImportDefinitions
         Dim pl As New PhysicalLine(gl, 1, vbf)
         pl.Parse(False)
-        Dim vdl As VariableDeclarationLine = CType(CType(vbf.LogicalLines(0), VariableDeclarationLine), VariableDeclarationLine)
+        Dim vdl As VariableDeclarationLine = CType(vbf.LogicalLines(0), VariableDeclarationLine)
         Dim irt2 As IdentifierReferenceToken
         For Each irt2 In vdl.IdentifierReferenceTokens().Contents
             irt2.ResolveIdentifier(True)

@@ -447,9 +447,9 @@ Public Class frmConvertingMultipleProjects
         ' The elapsed time is shown as mm:ss with zero padding. For example, 75 seconds gives
         ' "01:15".
         If timeElapsed.Minutes < 10 Then strElapsedTime = strElapsedTime & "0"
-        strElapsedTime = strElapsedTime & CInt(timeElapsed.Minutes).ToString & ":"
+        strElapsedTime = strElapsedTime & timeElapsed.Minutes.ToString & ":"
         If timeElapsed.Seconds < 10 Then strElapsedTime = strElapsedTime & "0"
-        strElapsedTime = strElapsedTime & CInt(timeElapsed.Seconds).ToString
+        strElapsedTime = strElapsedTime & timeElapsed.Seconds.ToString
         Return strElapsedTime
     End Function
 
