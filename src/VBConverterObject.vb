@@ -57,8 +57,7 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' its matching predicate. Any kind that no class overrides always tests False.
     ''' </summary>
     Public Overridable Function IsAddHandlerLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -67,13 +66,11 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' must override each.
     ''' </summary>
     Public Overridable Function IsAggregateClosureLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAggregateLogicalLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -81,73 +78,59 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' way as the line ones.
     ''' </summary>
     Public Overridable Function IsAssemblyAttributeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAssignmentLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAttributeLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOptionLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBlankLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCommentLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCObjToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConditionalLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConditionalConstantLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConstantDeclarationLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConstructorLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsContinueLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDestructorLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDoLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -155,18 +138,15 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' it is overridden on its own.
     ''' </summary>
     Public Overridable Function IsElseLineAbstract() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEndIfLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEndClassLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -175,106 +155,86 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' other False.
     ''' </summary>
     Public Overridable Function IsEndFunctionOrSubLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEndRoutineLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEndSelectLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExitAggregateLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExitFunctionLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExitRoutineLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFinallyLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsForLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLabelLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSelectLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVariableConstantInitializerTokenCollection() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
     ''' The line, token and term problem predicates do not imply one another or IsVBFileProblem.
     ''' </summary>
     Public Overridable Function IsVBLineProblem() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVBTokenProblem() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVBTermProblem() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVariableConstantDeclarationLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVariableDeclarationLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWhileLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWithLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCaseLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCatchLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -283,8 +243,7 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' method is Overridable, a call through the interface runs the subclass override.
     ''' </summary>
     Public Overridable Function IsClassLine() As Boolean Implements IVBConverterObject.IsClassLine
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -292,113 +251,91 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' subclass that overrides any of them must keep the others in step itself.
     ''' </summary>
     Public Overridable Function IsConditionalIfThenLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCustomEventLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCustomRaiseEventLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDelegateLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsElseIfLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEnumLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEnumMemberLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEventLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsForEachLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFunctionLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIfThenLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsImportsLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInheritsLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInterfaceLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLoopLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsModuleLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNamespaceLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNamedAggregateLogicalLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOnErrorGotoLabelLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRemoveHandlerLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsReturnLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRoutineCallLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -407,8 +344,7 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' specific predicate must override both.
     ''' </summary>
     Public Overridable Function IsRoutineLineAbstract() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSimpleIfThenLine() As Boolean
@@ -417,18 +353,15 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     End Function
 
     Public Overridable Function IsElseLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStructureLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSubLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -436,13 +369,11 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' same way as IsClassLine.
     ''' </summary>
     Public Overridable Function IsTypeLine() As Boolean Implements IVBConverterObject.IsTypeLine
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPropertyGetLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -451,28 +382,23 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' predicate.
     ''' </summary>
     Public Overridable Function IsPropertyGetOrSetLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPropertyLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPropertySetLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOperatorLine() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDefaultCompilerError() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
 #End Region
@@ -486,8 +412,7 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' category it belongs to.
     ''' </summary>
     Public Overridable Function IsAdditionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -496,128 +421,103 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' MultiplicationEquals, SubtractionEquals and ColonEquals.
     ''' </summary>
     Public Overridable Function IsAdditionEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAddHandlerToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAddressOfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAggregateNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAliasToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAndAlsoToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAndToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAnsiToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsArgumentNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsArrayEndToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsArrayStartToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsArrayToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAssemblyToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAssignmentToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAttributeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAttributeStartToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAttributeEndToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsAutoToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBackslashToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBinaryToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBlankToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBooleanValueToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBooleanVariableTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsBuiltInFunctionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -625,33 +525,27 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' check and the specific check need overriding.
     ''' </summary>
     Public Overridable Function IsByRefOrByValToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsByRefToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsByValToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCallToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCaseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCatchToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -660,18 +554,15 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' should hold, the class overrides both.
     ''' </summary>
     Public Overridable Function IsCBoolToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCByteToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCDateToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCDblToken() As Boolean
@@ -679,131 +570,106 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     End Function
 
     Public Overridable Function IsCCharToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCDecToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCharacterToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
     ''' IsCharsetModifierToken is independent of IsAnsiToken, IsUnicodeToken and IsAutoToken.
     ''' </summary>
     Public Overridable Function IsCharsetModifierToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCIntToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsClassToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsClassNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCLngToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsColonEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCommaToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCommentToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCompareToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConcatenationToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConcatenationEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConstantNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsConstToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCSngToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCShortToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCStrToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsCustomToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDateToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDecimalToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDeclareToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDefaultToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -811,133 +677,107 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' and overriding one does not change the other.
     ''' </summary>
     Public Overridable Function IsDefiningIdentifier() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDefiningIdentifierToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDelegateNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDelegateToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDimToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDirectCastToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDivisionEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDivisionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsDoToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEachToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsElseIfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsElseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEndToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEnumMemberNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEnumNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEnumToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEraseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsErrorToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEventToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsEventNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExceptionNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExitToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExplicitToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExponentiationToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalFunctionNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -950,133 +790,107 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     End Function
 
     Public Overridable Function IsExternalMethodAliasToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalMethodClauseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalMethodLibToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalMethodNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalModule() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalObject() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalType() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalSubNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsExternalSourceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFalseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFinallyToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFloatingPointToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsForToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFriendToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFunctionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsFunctionNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGenericTypeNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGetTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGetToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGoSubToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGotoToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGreaterThanOrEqualToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsGreaterThanToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsHandlesToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsHexToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIdentifierReferenceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1084,73 +898,59 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' override because the method is Overridable.
     ''' </summary>
     Public Overridable Function IsIdentifierToken() As Boolean Implements IVBConverterObject.IsIdentifierToken
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIfThenToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsImplementsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsImportAliasNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsImportsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsImportTypeNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInformationFunctionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInheritsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInterfaceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInterfaceNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInterfaceReferenceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInterfaceMemberNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsInToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1158,23 +958,19 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' separate from IsIsToken and IsNotToken.
     ''' </summary>
     Public Overridable Function IsIsEqualToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIsNotToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIsNothingToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1182,79 +978,65 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' defaults.
     ''' </summary>
     Public Overridable Function IsIntegerToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIntegerTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsIntegerVariableTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsKeywordToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLabelToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLabelIdentifierToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
     ''' IsParenthesisToken is independent of IsLeftParenToken and IsRightParenToken.
     ''' </summary>
     Public Overridable Function IsLeftParenToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
     ''' IsShiftToken is independent of IsLeftShiftToken and IsRightShiftToken.
     ''' </summary>
     Public Overridable Function IsLeftShiftToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLessThanOrEqualToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLessThanToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLibToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLikeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLineContinuationToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLineSplitToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1262,28 +1044,23 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' IsStringToken, IsNumericToken, IsHexToken, IsOctalToken, IsTrueToken and IsFalseToken.
     ''' </summary>
     Public Overridable Function IsLiteralToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLogicalToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsLoopToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMathematicalOperatorToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1291,98 +1068,79 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' such as IsSharedToken or IsOverridesToken.
     ''' </summary>
     Public Overridable Function IsModifierToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsModuleNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsModuleToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsModulusToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMultiplicationEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMultiplicationToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMustInheritToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMustOverrideToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMyBaseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsMyClassToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNamespaceNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNamespaceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNewToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNextToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNotEqualToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNotInheritableToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNotOverridableToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNothingToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNotToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1390,108 +1148,87 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' IsShortToken and IsSingleToken.
     ''' </summary>
     Public Overridable Function IsNumericToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNumericTypeNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsNumericVariableNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsObjectToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOctalToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOffToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOnToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOperatorToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOperatorKeywordToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOperatorNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOptionalToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOptionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOrElseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOrToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOverloadsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOverridableToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsOverridesToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsParamArrayToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsParenthesisToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPartialToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1500,88 +1237,71 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' and IsRegionToken.
     ''' </summary>
     Public Overridable Function IsPoundConstToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPoundEndToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPoundElseToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPoundElseIfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPoundExternalSourceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPoundIfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPoundRegionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPreserveToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPrivateToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPropertyToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPropertyNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsProtectedToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsPublicToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRaiseEventToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsReadOnlyToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsReDimToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRegionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1589,108 +1309,87 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' and Like predicates.
     ''' </summary>
     Public Overridable Function IsRelationalOperatorToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRemToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRemoveHandlerToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsResumeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsReturnToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRightParenToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRightShiftToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsRoutineNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSelectToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSetToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsShadowsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSharedToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsShiftToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsShortToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsShortVariableTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSingleToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSpecialCharacterToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStaticToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStepToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStopToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStrictToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1702,13 +1401,11 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     End Function
 
     Public Overridable Function IsStringToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStructureNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsStructureToken() As Boolean
@@ -1717,43 +1414,35 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     End Function
 
     Public Overridable Function IsSubNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSubToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSubtractionEqualsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSubtractionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSuperclassReferenceToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsSyncLockToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsThenToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsThrowToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1761,114 +1450,93 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' specific predicate. Token classes answer True here only when they override it.
     ''' </summary>
     Public Overridable Function IsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsToToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTrueToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTryCastToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTryToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTypeConversionToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTypeNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTypeOfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsUndefinedToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsUnicodeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsUntilToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsValueToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVariableConstantNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVariableNameToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVariantToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
     ''' VBConverterIndexedObjectCollection does not override this, so it answers False here.
     ''' </summary>
     Public Overridable Function IsVBConverterObjectCollection() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVbCrLfToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
     ''' IsVBScriptFile and IsVBScriptProject default to False like the element predicates.
     ''' </summary>
     Public Overridable Function IsVBScriptFile() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVBScriptProject() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsVbTabToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1876,8 +1544,7 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' IsShortVariableTypeToken and IsIntegerVariableTypeToken.
     ''' </summary>
     Public Overridable Function IsVBVariableTypeToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     ''' <summary>
@@ -1885,38 +1552,31 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' IsFriendToken.
     ''' </summary>
     Public Overridable Function IsVisibilityToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWhenToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWhileToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWithEventsToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWithToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsWriteOnlyToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
     Public Overridable Function IsXorToken() As Boolean
-        Dim result As Boolean = False
-        Return result
+        Return False
     End Function
 
 #End Region
@@ -1930,8 +1590,7 @@ Public MustInherit Class VBConverterObject : Implements IVBConverterObject
     ''' so an element type with no override adds nothing to the translated output.
     ''' </summary>
     Public Overridable Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String Implements IVBConverterObject.ToTargetLanguage
-        Dim result As String = ""
-        Return result
+        Return ""
     End Function
 
 #End Region
