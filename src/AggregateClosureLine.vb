@@ -73,8 +73,7 @@ FindOpenParent:
     End Property
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim retval As String = "}"
-        Return retval
+        Return "}"
     End Function
 
 End Class

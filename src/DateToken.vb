@@ -34,8 +34,7 @@ Public NotInheritable Class DateToken
 		' "#x#" is written as DateTime.Parse("x", invariant culture), which is evaluated at run time.
 		' The literal is always month/day, whatever the culture of the machine that runs it.
 		Dim u As String = """" & Replace(Value, "#", "") & """"
-		Dim s As String = "DateTime.Parse(" & u & ", System.Globalization.CultureInfo.get_InvariantCulture())"
-		return s
+		return "DateTime.Parse(" & u & ", System.Globalization.CultureInfo.get_InvariantCulture())"
 	End Function
 
 	Public Overrides Function Definition() As IIdentifierDefinition

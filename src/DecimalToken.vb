@@ -39,9 +39,7 @@ Public NotInheritable Class DecimalToken
 
 		' Swaps the trailing type character for the target's decimal suffix, so "12.5D" becomes
 		' "12.5" followed by TargetDecimalModifier.
-		Dim s As String = Strings.Left(Value, Value.Length - 1) & ModJSharp.TargetDecimalModifier
-
-		Return s
+		Return Strings.Left(Value, Value.Length - 1) & ModJSharp.TargetDecimalModifier
 
 	End Function
 

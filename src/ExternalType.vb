@@ -432,8 +432,7 @@ Public Class ExternalType
             ' Nothing is returned.
             If l.Length = 0 Then Return Nothing
             Dim pi As PropertyInfo = CType(l(0), PropertyInfo)
-            Dim e As ExternalType = InstanceFor(pi.PropertyType)
-            Return e
+            Return InstanceFor(pi.PropertyType)
         Catch ex As Exception
             Return Nothing
         End Try

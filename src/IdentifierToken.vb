@@ -56,10 +56,7 @@ Public MustInherit Class IdentifierToken
     '********************************************************************************************
     Public Overridable Function IsTypeDefinition() As Boolean Implements IIdentifierDefinition.IsTypeDefinition
 
-      Dim bReturn As Boolean = False
-
-
-      Return bReturn
+      Return False
 
     End Function
 
@@ -437,9 +434,7 @@ Public MustInherit Class IdentifierToken
   'returns a boolean variable indicating if this IdentifierToken is unknown
   '********************************************************************************************
   Public Function IsUnknown() As Boolean Implements IIdentifierDefinition.IsUnknown
-      Dim bReturn As Boolean = False
-
-      Return bReturn
+      Return False
   End Function
   '********************************************************************************************
   'RoutineNameToken - serves to identify this token instance as an instance of the
@@ -660,9 +655,7 @@ Public MustInherit Class IdentifierToken
   End Function
 
     Public Overridable Function IsStruct() As Boolean Implements IIdentifierDefinition.IsStruct
-        Dim bReturn As Boolean = False
-
-        Return bReturn
+        Return False
     End Function
 
     '*********************************************************************
@@ -762,15 +755,11 @@ Public MustInherit Class IdentifierToken
     End Function
 
     Public Overridable Function IsShared() As Boolean Implements IIdentifierDefinition.IsShared
-        Dim bReturn As Boolean = False
-
-        Return bReturn
+        Return False
     End Function
 
     Public Function IsField() As Boolean Implements IIdentifierDefinition.IsField
-        Dim bReturn As Boolean = False
-
-        Return bReturn
+        Return False
     End Function
 
 
@@ -792,9 +781,7 @@ Public MustInherit Class IdentifierToken
   End Function
 
     Public Overridable Function IsEnum() As Boolean Implements IIdentifierDefinition.IsEnum
-        Dim bReturn As Boolean = False
-
-        Return bReturn
+        Return False
     End Function
 
     Public Function IsTokenDefinition() As Boolean Implements IIdentifierDefinition.IsTokenDefinition

@@ -139,8 +139,7 @@ Public MustInherit Class LogicalLine
     ''' </summary>
     Overridable Property Modifiers() As ModifierTokenCollection
         Get
-            Dim modList As ModifierTokenCollection = Nothing
-            Return modList
+            Return Nothing
         End Get
 
         Set(ByVal modifierTokens As ModifierTokenCollection)
@@ -241,9 +240,7 @@ Public MustInherit Class LogicalLine
     End Sub
 
     Public Overridable Function IsValidCaseBlockTerminationLine() As Boolean
-        Dim foundValidLine As Boolean = False
-
-        Return foundValidLine
+        Return False
     End Function
 
     Public Sub AddConversionProblem(ByVal conversionProblem As ConversionProblem)
@@ -388,9 +385,7 @@ Public MustInherit Class LogicalLine
     End Property
 
     Public Overrides Function ToString() As String
-        Dim s As String = Text
-
-        Return s
+        Return Text
     End Function
 
     ''' <summary>
@@ -398,9 +393,7 @@ Public MustInherit Class LogicalLine
     ''' UndefinedLine constructor.
     ''' </summary>
     Protected Overridable Function Parse() As Boolean
-        Dim success As Boolean = True
-
-        Return success
+        Return True
     End Function
 
 #End Region
@@ -974,9 +967,7 @@ Public MustInherit Class LogicalLine
 
     Public Overridable ReadOnly Property ShouldConvertToTargetLanguage() As Boolean
         Get
-            Dim shouldConvert As Boolean = True
-
-            Return shouldConvert
+            Return True
         End Get
     End Property
     ''' <summary>
@@ -984,9 +975,7 @@ Public MustInherit Class LogicalLine
     ''' only attributes, trailing tokens and braces.
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim s As String = ""
-
-        Return s
+        Return ""
     End Function
 
     Public Function LeadingTokensToTargetLanguage() As String
@@ -1058,8 +1047,7 @@ Public MustInherit Class LogicalLine
     ''' </summary>
     Public Overridable ReadOnly Property IsSignificant() As Boolean
         Get
-            Dim significant As Boolean = True
-            Return significant
+            Return True
         End Get
     End Property
 
@@ -1068,9 +1056,7 @@ Public MustInherit Class LogicalLine
     ''' </summary>
     Public Overridable ReadOnly Property ShouldHaveBraceAfterLine() As Boolean
         Get
-            Dim braceAfterLine As Boolean = False
-
-            Return braceAfterLine
+            Return False
         End Get
     End Property
     ''' <summary>
@@ -1079,9 +1065,7 @@ Public MustInherit Class LogicalLine
     ''' </summary>
     Public Overridable ReadOnly Property ShouldHaveBraceBeforeLine() As Boolean
         Get
-            Dim braceBeforeLine As Boolean = False
-
-            Return braceBeforeLine
+            Return False
         End Get
     End Property
 
@@ -1164,9 +1148,7 @@ Public MustInherit Class LogicalLine
 
     Public Overridable ReadOnly Property IsStartupObject() As Boolean
         Get
-            Dim startupObject As Boolean = False
-
-            Return startupObject
+            Return False
         End Get
     End Property
 

@@ -1318,8 +1318,7 @@ Public Module ModDatabase
     ''' Nothing when no project has this id.
     ''' </summary>
     Public Function GetProject(ByVal projectId As Integer) As Hashtable
-        Dim h As Hashtable = GetRow("Project", projectId)
-        Return h
+        Return GetRow("Project", projectId)
     End Function
 
     Public Function InsertProjectGroupProject(ByVal projectGroupId As Integer, ByVal projectFileName As String) As Integer

@@ -154,8 +154,7 @@ Public NotInheritable Class ProjectPctDoneComputer
             done = done + TaskWeights(i) * pctDone
             exp = exp + TaskWeights(i)
         Next
-        Dim d As Double = done / exp
-        Return d
+        Return done / exp
     End Function
     ''' <summary>
     ''' Only tasks 0 through CurrentTaskNbr are written, so tasks never reached drop out of the

@@ -27,8 +27,7 @@ Inherits BuiltInStatement
 #Region "ToTargetLanguage"
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
 		' String.TrimEnd() given only the space character removes trailing spaces from the argument.
-		Dim result As String = Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
-		Return result
+		Return Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
 	End Function 'ToTargetLanguage
 #End Region 'ToTargetLanguage
 

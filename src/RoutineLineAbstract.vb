@@ -37,8 +37,7 @@ Public MustInherit Class RoutineLineAbstract
     ' Because the modifiers can be on the same line as the Sub, need our own modifier collection such that this line
     ' controls the tokens instead of the modifier collection.
     Protected Overrides Function CreateModifierCollection(ByVal tokens As TokenCollection, ByVal startIndex As Integer, ByVal endIndex As Integer) As ModifierTokenCollection
-        Dim mtc As ModifierTokenCollection = New ModifierTokenCollection(tokens, startIndex, endIndex)
-        Return mtc
+        Return New ModifierTokenCollection(tokens, startIndex, endIndex)
     End Function
 
 #Region "Property With's"

@@ -24,8 +24,7 @@ Public Class SideBySideCodeTable
 	''' Each property getter and setter below reads or writes a column of this table.
 	''' </summary>
 	Public Overrides Function TableName() As String
-		Dim result As String = "SideBySideCode"
-		Return result
+		Return "SideBySideCode"
 	End Function
 
 #Region " CSLineNbr "
@@ -33,8 +32,7 @@ Public Class SideBySideCodeTable
 		Get
 			' A missing key gives Nothing, which CInt turns into 0; a DBNull value makes the cast
 			' throw.
-			Dim result As Integer = CInt(row.Item("CSLineNbr"))
-			Return result
+			Return CInt(row.Item("CSLineNbr"))
 		End Get
 		Set(ByVal Value As Integer)
 			Me.SetRowValue("CSLineNbr", Value)
@@ -46,8 +44,7 @@ Public Class SideBySideCodeTable
 	Public Property CSLineText() As String
 		Get
 			' A missing key gives Nothing through CStr; a DBNull value makes the cast throw.
-			Dim result As String = CStr(row.Item("CSLineText"))
-			Return result
+			Return CStr(row.Item("CSLineText"))
 		End Get
 		Set(ByVal Value As String)
 			Me.SetRowValue("CSLineText", Value)
@@ -58,8 +55,7 @@ Public Class SideBySideCodeTable
 #Region " VBLineNbr "
 	Public Property VBLineNbr() As Integer
 		Get
-			Dim result As Integer = CInt(row.Item("VBLineNbr"))
-			Return result
+			Return CInt(row.Item("VBLineNbr"))
 		End Get
 		Set(ByVal Value As Integer)
 			Me.SetRowValue("VBLineNbr", Value)
@@ -70,8 +66,7 @@ Public Class SideBySideCodeTable
 #Region " VBLineText "
 	Public Property VBLineText() As String
 		Get
-			Dim result As String = CStr(row.Item("VBLineText"))
-			Return result
+			Return CStr(row.Item("VBLineText"))
 		End Get
 		Set(ByVal Value As String)
 			Me.SetRowValue("VBLineText", Value)

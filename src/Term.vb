@@ -634,10 +634,7 @@ AppendDefault:
         'Used to obtain the namespace from cache to prevent a long interation
         'over the class or structure contents in the file
         'Return true of found in cache, false if not
-        Dim bFound As Boolean = False
-
-
-        Return bFound
+        Return False
     End Function
 
     ''' <summary>

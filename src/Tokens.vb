@@ -142,8 +142,7 @@ Public NotInheritable Class TypeConversionStatement
 
    Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
       If Me.FirstToken.IsTryCastToken Then
-         Dim Str As String = Me.Expression.ToTargetLanguage("") + " as " + Me.TargetType
-         Return Str
+         Return Me.Expression.ToTargetLanguage("") + " as " + Me.TargetType
       End If
       If Me.FirstToken.IsDirectCastToken Then
          Return Me.CastToTargetType

@@ -18,7 +18,6 @@ Public NotInheritable Class TrueToken
 	''' Visual Basic True is written in lowercase, as both C# and J# require.
 	''' </summary>
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		Dim Result As String = "true"
-		Return Result
+		Return "true"
 	End Function
 End Class

@@ -20,8 +20,7 @@ Public NotInheritable Class TryLine
 	End Property
 
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		Dim Result As String = "try"
-		Return Result
+		Return "try"
 	End Function
 
 	Public Overrides Function IsExitableLine() As Boolean

@@ -41,8 +41,7 @@ Public MustInherit Class TypeLine
 	''' The declaration line itself writes nothing.
 	''' </summary>
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		Dim Result As String = ""
-		Return Result
+		Return ""
 	End Function
 
 	Public Function ChildRoutineNamed(ByVal name As String) As RoutineLineAbstract

@@ -810,8 +810,7 @@ Public Class VBProjectFile
             t = Mid$(t, 4)
         Loop
         Dim parts() As String = Split(Me.Directory, "\")
-        Dim result As String = String.Join("\", parts, 0, parts.Length - i) & "\" & t
-        Return result
+        Return String.Join("\", parts, 0, parts.Length - i) & "\" & t
     End Function
 
     Private Sub AddToNonVbFiles(ByVal fileName As String)

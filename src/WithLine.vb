@@ -80,8 +80,7 @@ Public NotInheritable Class WithLine
             Case "System.Int32"
                 typename = "int"
         End Select
-        Dim ctl As String = String.Concat(typename, " ", WithVariableName(), " = ", Expression().ToTargetLanguage(), ";")
-        Return ctl
+        Return String.Concat(typename, " ", WithVariableName(), " = ", Expression().ToTargetLanguage(), ";")
     End Function
 
     ''' <summary>

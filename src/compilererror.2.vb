@@ -58,9 +58,7 @@ Public MustInherit Class CompilerError
     ''' </summary>
     '''----------------------------------------------------------------------------------------
     Public Overridable Function ShouldIgnore() As Boolean
-        Dim r As Boolean = False
-
-        Return r
+        Return False
     End Function
 
     '''----------------------------------------------------------------------------------------
@@ -146,9 +144,7 @@ Public MustInherit Class CompilerError
     Protected Overridable Function ForceFix() As Boolean
         ' Fix normally refuses a result already in UsedLines. Returning True lets a subclass apply
         ' such a line again.
-        Dim r As Boolean = False
-
-        Return r
+        Return False
     End Function
 
     '''----------------------------------------------------------------------------------------
