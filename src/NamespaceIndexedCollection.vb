@@ -18,8 +18,7 @@ Public NotInheritable Class NamespaceIndexedCollection
         Try
             'Don't add the same namespace name and namespaceline more than once
             If Not Me.Contains(nameSpaceName) Then
-                ' The two-argument Add creates the collection and then adds Nothing to it, so the
-                ' entry's first element is Nothing.
+                ' The two-argument Add creates an empty collection; Nothing itself is not stored.
                 Me.Add(nameSpaceName, CType(Nothing, NamespaceLine))
             End If
         Catch ex As System.Exception
