@@ -255,10 +255,10 @@ Public NotInheritable Class PhysicalLine
             Else
               stringBuilder = stringBuilder + currentChar
             End If
-          Case "+"c
-            ' A "+" after a numeric mantissa ending in E and before a digit stays inside the
-            ' number, so "1E+5" is one token. Otherwise "+" is flushed on its own, unless "="
-            ' follows, in which case it waits so the "=" case can emit "+=".
+          Case "+"c, "-"c
+            ' A "+" or "-" after a numeric mantissa ending in E and before a digit stays inside
+            ' the number, so "1E+5" and "1.5E-3" are one token. Otherwise the sign is flushed on
+            ' its own, unless "=" follows, in which case it waits so the "=" case can emit "+=" or "-=".
             If stringBuilder.Length > 1 AndAlso Right(stringBuilder, 1).ToUpper = "E"c AndAlso
             IsNumeric(Left(stringBuilder, stringBuilder.Length - 1)) AndAlso charCounter < lastChar AndAlso
             IsNumeric(textAsCharArray(charCounter + 1)) Then
@@ -275,25 +275,8 @@ Public NotInheritable Class PhysicalLine
                 End If
               End If
             End If
-          ' The "-", "*" and "/" cases follow the same pattern: a single operator token, or held
+          ' The "*" and "/" cases follow the same pattern: a single operator token, or held
           ' back when "=" follows so a compound operator forms.
-          Case "-"c
-            If stringBuilder.Length > 1 AndAlso Right(stringBuilder, 1).ToUpper = "E"c AndAlso
-            IsNumeric(Left(stringBuilder, stringBuilder.Length - 1)) AndAlso charCounter < lastChar AndAlso
-            IsNumeric(textAsCharArray(charCounter + 1)) Then
-              stringBuilder = stringBuilder + currentChar
-            Else
-              AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
-              stringBuilder = currentChar
-              startOfStringPos = charCounter
-              If charCounter < lastChar Then
-                If Not textAsCharArray(charCounter + 1) = "="c Then
-                  AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
-                  stringBuilder = ""
-                  startOfStringPos = charCounter + 1
-                End If
-              End If
-            End If
           Case "*"c
             AddToken(stringBuilder, startOfStringPos, currentLogicalLine, inAttribute)
             stringBuilder = currentChar
