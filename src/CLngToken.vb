@@ -1,5 +1,5 @@
 ''' <summary>
-''' The CLng keyword. Only the call name System.Convert.ToInt32 is written for it.
+''' The CLng keyword. Only the call name System.Convert.ToInt64 is written for it.
 ''' </summary>
 Public NotInheritable Class CLngToken
     Inherits BuiltInFunctionToken
@@ -20,6 +20,6 @@ Public NotInheritable Class CLngToken
     End Property
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Return "System.Convert.ToInt32"
+        Return "System.Convert.ToInt64"
     End Function
 End Class
