@@ -2,7 +2,8 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
-''' Represents a "#Const NAME = expr" line. It is emitted as a "#define" directive.
+''' Represents a "#Const NAME = expr" line. It is emitted as a "#define" directive, or "#undef" for
+''' a False or 0 value.
 ''' </summary>
 Public NotInheritable Class ConditionalConstantLine
 	Inherits NonAggregateLogicalLine
@@ -92,7 +93,9 @@ Public NotInheritable Class ConditionalConstantLine
 
 
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		' Only the name is written. "#Const DEBUG = True" gives "#define DEBUG".
+		' Only the name is written. "#Const DEBUG = True" gives "#define DEBUG", and a False or 0
+		' value gives "#undef DEBUG".
 		ToTargetLanguage = "#define " & Name.ToTargetLanguage
+		If Expression.ToTargetLanguage.Trim = "false" OrElse Expression.ToTargetLanguage.Trim = "0" Then ToTargetLanguage = "#undef " & Name.ToTargetLanguage
 	End Function
 End Class
