@@ -245,11 +245,11 @@ Public MustInherit Class NamedAggregrateLogicalLine : Inherits AggregateLogicalL
         End If
 
         Me.Arguments = Nothing
-        ' With no left parenthesis, rightParenIndex stays 0, so any As token found below counts as
-        ' a return type.
+        ' With no left parenthesis right after the name, rightParenIndex stays 0, so any As token
+        ' found below counts as a return type; "Property P As Integer()" has no argument list.
         leftParenIndex = Me.IndexOfFirstTokenType(GetType(LeftParenToken))
         rightParenIndex = 0
-        If leftParenIndex <> -1 Then
+        If leftParenIndex <> -1 AndAlso Me.Tokens.Contents(leftParenIndex) Is nameToken.NextLogicalToken Then
             rightParenIndex = CType(Me.Tokens.Contents(leftParenIndex), LeftParenToken).MatchingRightParenToken.LogicalLineIndex
             ' -1 means the left parenthesis has no matching right one.
             If rightParenIndex = -1 Then
