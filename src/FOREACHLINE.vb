@@ -165,16 +165,19 @@ Public NotInheritable Class ForEachLine
         sb.Append("{")
         sb.Append(vbCrLf)
         'Copy the existing Dim statement--changing the right hand side to the casted
+        Dim sType As String = TargetObjectClass
         If Not Me.LoopControlVariableDef Is Nothing Then
             sb.Append(Me.LoopControlVariableDef.Type.ToTargetLanguage)
             sb.Append(" ")
             sb.Append(Me.LoopControlVariableDef.Name.ToTargetLanguage)
+            sType = Me.LoopControlVariableDef.Type.ToTargetLanguage
         Else
             sb.Append(Me.LoopControlVariable.Name(0, -1))
+            If Not Me.LoopControlVariable.Definition Is Nothing Then sType = CType(Me.LoopControlVariable.Definition, VariableConstantNameToken).Definition.Type.ToTargetLanguage
         End If
         sb.Append(" = ")
-        sb.Append(sEnumerator)
-        sb.Append(".get_Current();")
+        sb.Append(ModMain.ConvertToType(sEnumerator & ".get_Current()", sType, TargetObjectClass))
+        sb.Append(";")
 
 
         sRetVal = sb.ToString()
@@ -206,8 +209,9 @@ Public NotInheritable Class ForEachLine
             sb.Append(Me.LoopControlVariableDef.Name.ToTargetLanguage)
         Else
             ' C# foreach must declare its iteration variable. When the loop uses an existing
-            ' variable, a tempLoopVar_ copy of its type is declared and then assigned back, e.g.
-            ' "foreach (int tempLoopVar_i in a)" followed by "i = tempLoopVar_i;".
+            ' variable, a tempLoopVar_ copy of its type (Object when the variable's definition is
+            ' not resolved) is declared and then assigned back, e.g. "foreach (int tempLoopVar_i in
+            ' a)" followed by "i = tempLoopVar_i;".
             If Not Me.LoopControlVariable.Definition Is Nothing Then
                 Dim v As VariableConstantNameToken = CType(Me.LoopControlVariable.Definition, VariableConstantNameToken)
                 If Not v Is Nothing Then
@@ -216,6 +220,9 @@ Public NotInheritable Class ForEachLine
                     sb.Append(" " & sTemp)
                     sb.Append(Me.LoopControlVariable.ToTargetLanguage)
                 End If
+            Else
+                bNeedToAddLoopVarDef = True
+                sb.Append(TargetObjectClass & " " & sTemp & Me.LoopControlVariable.ToTargetLanguage)
             End If
             'Does this for variable need to be def'd?  yes if not def'd already
 
