@@ -20,8 +20,8 @@ Public NotInheritable Class ImplementsLine 'ImplementsStmt
         End Get
     End Property
     ''' <summary>
-    ''' Only inside a class does this succeed. Tokens from the second to the last become the class's
-    ''' interface list, and any other parent returns False.
+    ''' Only inside a class does this succeed. Tokens from the second to the last are added to the
+    ''' class's interface list, and any other parent returns False.
     ''' </summary>
     Protected Overrides Function Parse() As Boolean
         'Syntax checking is assumed to be performed by the compiler
@@ -31,7 +31,8 @@ Public NotInheritable Class ImplementsLine 'ImplementsStmt
             tl = LastLogicalToken
             If IsNothing(tl) Then Return False
             cl = DirectCast(Me.Parent, ClassLine)
-            cl.Interfaces = New InterfaceNameTokenCollection(Me.Tokens, Me.SecondLogicalToken.LogicalLineIndex, tl.LogicalLineIndex)
+            If IsNothing(cl.Interfaces) Then cl.Interfaces = New InterfaceNameTokenCollection
+            cl.Interfaces.Add(New InterfaceNameTokenCollection(Me.Tokens, Me.SecondLogicalToken.LogicalLineIndex, tl.LogicalLineIndex))
             Return True
         End If
         Return False
