@@ -80,8 +80,8 @@ Public Class ArgumentDefinition
     End Function
 
     ''' <summary>
-    ''' The name is the first token that is neither Optional nor ByRef/ByVal. If every token is one
-    ''' of those, the loop ends and EndIndex + 1 is returned.
+    ''' The name is the first token that is neither Optional, ByRef/ByVal nor ParamArray. If every
+    ''' token is one of those, the loop ends and EndIndex + 1 is returned.
     ''' </summary>
     Protected NotOverridable Overrides ReadOnly Property GetNameIndex() As Int32
         Get
@@ -89,7 +89,7 @@ Public Class ArgumentDefinition
             Dim vToken As Token
             For i = StartIndex To EndIndex
                 vToken = CType(Line.Tokens.Contents(i), Token)
-                If Not vToken.IsOptionalToken AndAlso Not vToken.IsByRefOrByValToken Then
+                If Not vToken.IsOptionalToken AndAlso Not vToken.IsByRefOrByValToken AndAlso Not vToken.IsParamArrayToken Then
                     Return i
                 End If
             Next
