@@ -74,8 +74,8 @@ Public Class CompilerErrorVJS1301
             Case "BOOL"
                 f = "System.Convert.ToBoolean"
             Case "OBJECT"
-                ' A long or short converted to Object is cast to Int64 or Int16 around the
-                ' operand.
+                ' A long, short or int converted to Object is cast to Int64, Int16 or Int32
+                ' around the operand.
                 Select Case FromType().ToUpper()
                     Case "LONG"
                         ' Mid from length + 1 keeps the text after the operand.
@@ -86,6 +86,13 @@ Public Class CompilerErrorVJS1301
                         newLine = beforeCol & "(System.Int16) (" & firstPartAfterOp & ") " & Mid(pastCol, firstPartAfterOp.Length + 1)
                         Fixed = True
                         Return newLine
+                    Case "INT"
+                        newLine = beforeCol & "(System.Int32) (" & firstPartAfterOp & ") " & Mid(pastCol, firstPartAfterOp.Length + 1)
+                        Fixed = True
+                        Return newLine
+                    Case Else
+                        ' Other source types are not repaired; the line stays as it is.
+                        Return MyBase.FixLine
                 End Select
             ' Target types that are not listed get a plain cast.
             Case Else
