@@ -325,6 +325,7 @@ Public Module ModDatabase
             adapter.Fill(t)
             Return t
         Catch ex As Exception
+            HandleException(ex)
             Dim j As Integer = 0
             Dim s As String
             For Each s In parms
@@ -378,6 +379,7 @@ Public Module ModDatabase
                 Return r
             End If
         Catch ex As Exception
+            HandleException(ex)
             Dim j As Integer = 0
             Dim s As String
             For Each s In parms
