@@ -113,7 +113,7 @@ Public Class ConversionTests
             "Dim d As Double", "d = 3", "Dim m As Decimal", "m = 0", "s &= Chr(65 + n)", "Dim k() As Integer = New Integer(4) {}", "End Sub", _
             "Public Function E() As String", "Return CType(m_List, System.Collections.ArrayList).Count.ToString()", "End Function", _
             "Public Sub F(ByVal s As String, ByVal n As Integer)", "Dim c As Char = Chr(11)", "Dim p() As String = Split(s, ""'"")", _
-            "Dim q() As String = Split(s, vbCrLf)", "Mid(s, (n), 2) = ""xy""", "Dim i As Integer = Shell(""notepad"")", "End Sub", _
+            "Dim q() As String = Split(s, vbCrLf)", "Mid(s, (n), 2) = ""xy""", "Dim i As Integer = Shell(""notepad"")", "Dim l As Long = CLng(s)", "End Sub", _
             "End Class"})
         Dim console As New StringWriter
         Dim text As String = Nothing
@@ -143,6 +143,7 @@ Public Class ConversionTests
         Assert.Contains("String[] q = Microsoft.VisualBasic.Strings.Split(s, ""\r\n"", -1, Microsoft.VisualBasic.CompareMethod.Binary);", text)
         Assert.Contains("StringType.MidStmtStr(s, n, 2, ""xy"");", text)
         Assert.Contains("Interaction.Shell(""notepad"", 2, false, -1);", text)
+        Assert.Contains("long l = System.Convert.ToInt64(s);", text)
         Assert.DoesNotContain("Exception", console.ToString())
     End Sub
 
@@ -151,12 +152,14 @@ Public Class ConversionTests
     ''' </summary>
     <Fact>
     Public Sub ConvertsDeclarationsLiteralsAndNestedBlocks()
-        Dim script As New VBScriptProject(New String() {"Public Class G", _
+        Dim script As New VBScriptProject(New String() {"#Const TRACE = False", "Public Class G", _
+            "Implements System.IDisposable", "Implements System.ICloneable", _
             "Public Enum E", "A = 5", "B = 2", "C", "End Enum", _
             "Public Delegate Function Names(ByVal a As Integer) As String()", _
             "Declare Function GetTickCount Lib ""kernel32"" ()", _
             "Private m_A() As Integer", _
             "Public ReadOnly Property Items() As Integer()", "Get", "Items = m_A", "End Get", "End Property", _
+            "Public ReadOnly Property Copy As Integer()", "Get", "Return m_A", "End Get", "End Property", _
             "Public Class Inner", "Private m_B As Integer = Count", "Public Sub New()", "m_B = 5", "End Sub", _
             "Public ReadOnly Property Count() As Integer", "Get", "Return 1", "End Get", "End Property", "End Class", _
             "Public Function F(ByVal x As Integer, ByVal a As Boolean, ByVal b As Boolean) As Double", _
@@ -164,6 +167,7 @@ Public Class ConversionTests
             "Dim w(Math.Max(2, 3)) As Integer", _
             "If a Then If b Then x = 1 Else x = 2 Else x = 3", _
             "Select Case x", "Case = 7", "Return 1", "End Select", _
+            "For Each i As Integer In w", "For Each x In w", "Next", "Next", _
             "Return d * theorem", "End Function", "End Class"})
         script.DoConversion()
         Dim text As String = script.ConvertedText()
@@ -179,6 +183,27 @@ Public Class ConversionTests
         Assert.Contains("x = 3;", text)
         Assert.DoesNotContain("Else", text)
         Assert.Contains("case 7:", text)
+        Assert.Contains("#undef TRACE", text)
+        Assert.Contains("public class G implements System.IDisposable, System.ICloneable", text)
+        Assert.Contains("public int[] get_Copy()", text)
+        Assert.Contains("int i = System.Convert.ToInt32(i_Enumerator.get_Current());", text)
+        Assert.Contains("x = System.Convert.ToInt32(x_Enumerator.get_Current());", text)
+    End Sub
+
+    ''' <summary>
+    ''' A J# compiler error, as the Build pane lists it, repaired in the converted line it names.
+    ''' </summary>
+    <Fact>
+    Public Sub FixesConvertedLineFromCompilerError()
+        Dim script As New VBScriptProject(New String() {"Public Sub Box(ByVal n As Integer)", "Dim o As Object", "o = n", "End Sub"})
+        script.DoConversion()
+        Dim lines() As String = Split(script.ConvertedText(), vbCrLf)
+        Dim lineNbr As Integer = Array.FindIndex(lines, Function(l) l.Trim() = "o = n;") + 1
+        Dim column As Integer = lines(lineNbr - 1).IndexOf("n;") + 1
+        Dim compiler As New TargetLanguageCompiler(script)
+        compiler.CompilerResults = New CompilerResults(New ArrayList(New String() {"Script.jsl(" & lineNbr & "," & column & "): error VJS1301: Type 'int' cannot be converted to 'Object'"}), script)
+        Assert.True(compiler.FixProject())
+        Assert.Contains("o = (System.Int32) (n) ;", script.ConvertedText())
     End Sub
 
     <Fact>
